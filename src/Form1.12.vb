@@ -342,7 +342,7 @@ Partial Public Class Form1
         End Try
     End Sub
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
-        If TextBox1.Text <> "" Then MsgBox(TextBox21.Text)
+        If TextBox21.Text <> "" Then MsgBox(TextBox21.Text)
 
     End Sub
 

@@ -238,6 +238,7 @@ Partial Public Class Form1
             objResponse2 = objRequest2.GetResponse
             objSR2 = New System.IO.StreamReader(objResponse2.GetResponseStream())
 
+            downloadlinksfound.Text = objSR2.ReadToEnd()
             Dim fileString2 As String = downloadlinksfound.Text
 
             ' Each branch starts again from fileString2, so when several system checks match, only
@@ -358,7 +359,7 @@ Partial Public Class Form1
             Dim reader2 = New StreamReader(objResponse4.GetResponseStream())
             FileString4 = reader2.ReadToEnd()
 
-            readinfiles.Text = TextBox6.Text
+            readinfiles.Text = FileString4
 
             ' The last line containing the clinical system name, compared case-insensitively, is
             ' the one checked against the installed version. A "TPP Schema " line sets

@@ -1,0 +1,199 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives the console as the program does: its default Form1 lives on one STA thread with a
+''' message loop, and a Windows Forms timer on that thread answers the modal dialogs that the
+''' tests queue answers for, in order.
+''' </summary>
+Public Module Harness
+    Private pump As Control
+    Private ReadOnly answers As New List(Of Func(Of Form, Boolean))
+    ''' <summary>The text of each message box shown, in order.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    ''' <summary>The folder the vendor web stand-in serves, laid out as host\path.</summary>
+    Public WebRoot As String
+
+    ''' <summary>
+    ''' Starts the vendor web stand-in on a free port and points http_proxy at it, before the
+    ''' process makes its first web request.
+    ''' </summary>
+    Private Sub StartWeb()
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        WebRoot = Path.Combine(Path.GetTempPath(), "telrono-web-" & port)
+        Directory.CreateDirectory(WebRoot)
+        Dim web = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "web.exe"), port, WebRoot)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        web.BeginOutputReadLine()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() web.Kill()
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port)
+        For i = 1 To 100
+            Try
+                Using c As New Net.Sockets.TcpClient("127.0.0.1", port)
+                End Using
+                Exit For
+            Catch ex As Net.Sockets.SocketException
+                Thread.Sleep(100)
+            End Try
+        Next
+    End Sub
+
+    Private Sub EnsureUi()
+        If pump IsNot Nothing Then Return
+        StartWeb()
+        Dim ready As New ManualResetEvent(False)
+        Dim ui As New Thread(Sub()
+                                 Dim p As New Control()
+                                 p.CreateControl()
+                                 Dim handle = p.Handle
+                                 Dim t As New Windows.Forms.Timer With {.Interval = 100}
+                                 AddHandler t.Tick, AddressOf AnswerDialogs
+                                 t.Start()
+                                 pump = p
+                                 ready.Set()
+                                 Application.Run()
+                             End Sub)
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.IsBackground = True
+        ui.Start()
+        ready.WaitOne()
+    End Sub
+
+    ''' <summary>Runs f on the console's thread and returns its result.</summary>
+    Public Function OnUi(Of T)(f As Func(Of T)) As T
+        EnsureUi()
+        Dim result As T
+        Dim err As Exception = Nothing
+        pump.Invoke(New MethodInvoker(Sub()
+                                          Try
+                                              result = f()
+                                          Catch ex As Exception
+                                              err = ex
+                                          End Try
+                                      End Sub))
+        If err IsNot Nothing Then Throw New TargetInvocationException(err)
+        Return result
+    End Function
+
+    Public Sub OnUi(act As Action)
+        OnUi(Function()
+                 act()
+                 Return True
+             End Function)
+    End Sub
+
+    ''' <summary>Queues the buttons to press on the next message boxes, one each.</summary>
+    Public Sub Answer(ParamArray buttons() As String)
+        SyncLock answers
+            For Each b In buttons
+                Dim button = b
+                answers.Add(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso Press(f, button))
+            Next
+        End SyncLock
+    End Sub
+
+    ''' <summary>Queues the text to enter in the next input box.</summary>
+    Public Sub AnswerInput(text As String)
+        OnDialog(Function(f) f.GetType() Is GetType(Form) AndAlso f.Controls.OfType(Of TextBox).Any(),
+                 Sub(f)
+                     f.Controls.OfType(Of TextBox).First().Text = text
+                     Press(f, "OK")
+                 End Sub)
+    End Sub
+
+    ''' <summary>Queues an action on the next modal window that fits.</summary>
+    Public Sub OnDialog(fits As Func(Of Form, Boolean), act As Action(Of Form))
+        SyncLock answers
+            answers.Add(Function(f)
+                            If Not fits(f) Then Return False
+                            act(f)
+                            Return True
+                        End Function)
+        End SyncLock
+    End Sub
+
+    Private Function Press(f As Form, text As String) As Boolean
+        Dim all = f.Controls.OfType(Of Button)().ToList()
+        all.AddRange(f.Controls.OfType(Of Control).SelectMany(Function(c) c.Controls.OfType(Of Button)))
+        Dim b = all.First(Function(x) x.Text.Replace("&", "").Equals(text, StringComparison.OrdinalIgnoreCase))
+        b.PerformClick()
+        Return True
+    End Function
+
+    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Visible OrElse f.GetType().Name = "Form2" Then Continue For
+            Dim isBox = f.GetType().Name = "MessageBoxForm"
+            If isBox Then
+                Dim text = CStr(f.GetType().GetProperty("UIAMessage", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                If Messages.LastOrDefault() IsNot text Then Messages.Add(text)
+            End If
+            Dim handled = False
+            SyncLock answers
+                If answers.Count > 0 AndAlso answers(0)(f) Then
+                    answers.RemoveAt(0)
+                    handled = True
+                End If
+            End SyncLock
+            ' A message box that no test expected is closed with its safest answer.
+            If Not handled AndAlso isBox Then
+                Dim names = f.Controls.OfType(Of Button).Select(Function(b) b.Text.Replace("&", "")).ToList()
+                Press(f, If(names.Contains("No"), "No", names.First()))
+            End If
+            Exit For
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Starts the console in a working directory of the test's own, which holds the given files
+    ''' under their literal Windows names, as Mono reads them.
+    ''' </summary>
+    Public Function StartConsole(files As Dictionary(Of String, String)) As Form1
+        Dim dir = Path.Combine(Path.GetTempPath(), "telrono-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        For Each kv In files
+            File.WriteAllText(Path.Combine(dir, kv.Key), kv.Value)
+        Next
+        SyncLock answers
+            answers.Clear()
+        End SyncLock
+        Messages.Clear()
+        Return OnUi(Function()
+                        Environment.CurrentDirectory = dir
+                        TelroNo.My.MyProject.Forms.Form1 = Nothing
+                        Dim console = TelroNo.My.MyProject.Forms.Form1
+                        console.Show()
+                        Return console
+                    End Function)
+    End Function
+
+    ''' <summary>An Evmeria.ini for the practice.</summary>
+    Public Function Practice(code As String, name As String) As Dictionary(Of String, String)
+        Return New Dictionary(Of String, String) From {
+            {"C:\EvmeriaShared\EvmeriaSoft\Evmeria.ini", "Practice Code=" & code & vbCrLf & "Practice Name=" & name & vbCrLf}}
+    End Function
+
+    ''' <summary>Reads a private field of the console.</summary>
+    Public Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+    ''' <summary>Raises a control's event through its protected On... method, so the Handles clause runs.</summary>
+    Public Sub Raise(c As Control, onMethod As String, e As EventArgs)
+        OnUi(Sub() c.GetType().GetMethod(onMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, {e}))
+    End Sub
+End Module
+
+''' <summary>A test of the console: the console it started is disposed after it, without closing.</summary>
+Public MustInherit Class ConsoleTest
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        OnUi(Sub() TelroNo.My.MyProject.Forms.Form1 = Nothing)
+    End Sub
+End Class
