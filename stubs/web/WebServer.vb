@@ -1,5 +1,6 @@
 ' Stand-in for the vendor's web servers (downloads, version list, public-IP check, install-report web service).
-' Usage: web.exe <port> <root folder> [report log, default <root>/reports.log]; listens on 127.0.0.1:<port>.
+' Usage: web.exe <port> <root folder> [report log, default <root>/reports.log] [-]; listens on 127.0.0.1:<port>.
+' With "-" last, it ends when its standard input closes, as when the test run that started it ends.
 ' Requests come in proxy form (http_proxy points here) or origin form with a Host header.
 ' GET/HEAD: file <root>/<host>/<path> or 404; host ipcheck.example: the caller's address.
 ' POST (any host or path): SOAP ReportInstallResult, logged as one tab-separated line; answers true.
@@ -22,6 +23,14 @@ Module WebServer
         Dim listener As New TcpListener(IPAddress.Loopback, Integer.Parse(args(0)))
         listener.Start()
         Console.WriteLine("web stand-in on 127.0.0.1:" & args(0) & ", root " & root)
+        If args(args.Length - 1) = "-" Then
+            Dim watch As New Thread(Sub()
+                                        Console.In.ReadToEnd()
+                                        Environment.Exit(0)
+                                    End Sub)
+            watch.IsBackground = True
+            watch.Start()
+        End If
         Do
             Dim client As TcpClient = listener.AcceptTcpClient()
             Dim t As New Thread(Sub() Serve(client))

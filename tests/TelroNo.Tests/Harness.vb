@@ -19,7 +19,7 @@ Public Module Harness
 
     ''' <summary>
     ''' Starts the vendor web stand-in on a free port and points http_proxy at it, before the
-    ''' process makes its first web request.
+    ''' process makes its first web request. It ends when this process ends and closes its input.
     ''' </summary>
     Private Sub StartWeb()
         Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -28,9 +28,8 @@ Public Module Harness
         probe.Stop()
         WebRoot = Path.Combine(Path.GetTempPath(), "telrono-web-" & port)
         Directory.CreateDirectory(WebRoot)
-        Dim web = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "web.exe"), port, WebRoot)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim web = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}"" ""{2}/reports.log"" -", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "web.exe"), port, WebRoot)) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True})
         web.BeginOutputReadLine()
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() web.Kill()
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port)
         For i = 1 To 100
             Try
