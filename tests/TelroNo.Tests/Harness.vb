@@ -186,6 +186,18 @@ Public Module Harness
     Public Sub Raise(c As Control, onMethod As String, e As EventArgs)
         OnUi(Sub() c.GetType().GetMethod(onMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, {e}))
     End Sub
+
+    ''' <summary>Runs SQL as the postgres user on the local PostgreSQL and gives its rows.</summary>
+    Public Function Pg(database As String, sql As String) As Data.DataTable
+        Using c As New Npgsql.NpgsqlConnection("Server=127.0.0.1;Port=5432;Database=" & database & ";User Id=postgres;Password=<postgres-password>")
+            c.Open()
+            Dim t As New Data.DataTable
+            Using cmd As New Npgsql.NpgsqlCommand(sql, c)
+                t.Load(cmd.ExecuteReader())
+            End Using
+            Return t
+        End Using
+    End Function
 End Module
 
 ''' <summary>A test of the console: the console it started is disposed after it, without closing.</summary>
@@ -194,5 +206,33 @@ Public MustInherit Class ConsoleTest
 
     Public Sub Dispose() Implements IDisposable.Dispose
         OnUi(Sub() TelroNo.My.MyProject.Forms.Form1 = Nothing)
+    End Sub
+End Class
+
+''' <summary>
+''' A throwaway service for a test: an init script in /etc/init.d whose state is a file, so the
+''' services stand-in finds it, reads its status and starts and stops it. Dispose removes it.
+''' </summary>
+Public Class FakeService
+    Implements IDisposable
+    Private ReadOnly script, state As String
+
+    Public Sub New(name As String, Optional running As Boolean = False)
+        script = "/etc/init.d/" & name
+        state = Path.Combine(Path.GetTempPath(), "telrono-service-" & name.Replace(" ", "_").Replace("$", "_"))
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "case ""$1"" in start) touch '" & state & "' ;; stop) rm -f '" & state & "' ;; status) test -e '" & state & "' ;; esac" & vbLf)
+        Process.Start("chmod", "+x """ & script & """").WaitForExit()
+        If running Then File.WriteAllText(state, "") Else File.Delete(state)
+    End Sub
+
+    Public ReadOnly Property Running As Boolean
+        Get
+            Return File.Exists(state)
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        File.Delete(script)
+        File.Delete(state)
     End Sub
 End Class
