@@ -198,6 +198,18 @@ Public Module Harness
             Return t
         End Using
     End Function
+
+    ''' <summary>Runs SQL on EDTV2 through the SQL Server stand-in (.\APOLLOMED) and gives its rows.</summary>
+    Public Function Edt(sql As String) As Data.DataTable
+        Using c As New Data.SqlClient.SqlConnection("Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=sa;Connection Timeout=5")
+            c.Open()
+            Dim t As New Data.DataTable
+            Using cmd As New Data.SqlClient.SqlCommand(sql, c)
+                t.Load(cmd.ExecuteReader())
+            End Using
+            Return t
+        End Using
+    End Function
 End Module
 
 ''' <summary>A test of the console: the console it started is disposed after it, without closing.</summary>
