@@ -126,7 +126,7 @@ Public Module Harness
 
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
         For Each f In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Visible OrElse f.GetType().Name = "Form2" Then Continue For
+            If Not f.Visible OrElse Not f.Modal OrElse f.GetType().Name = "Form2" Then Continue For
             Dim isBox = f.GetType().Name = "MessageBoxForm"
             If isBox Then
                 Dim text = CStr(f.GetType().GetProperty("UIAMessage", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
