@@ -10,18 +10,6 @@ Public Class ServicesTests
         OnUi(Sub() GetType(Timer).GetMethod("OnTick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(console.Timer1, {EventArgs.Empty}))
     End Sub
 
-    ''' <summary>
-    ''' Answers the next message box. Harness's AnswerDialogs looks only at the first visible form,
-    ''' which is the console, so the box is looked for here.
-    ''' </summary>
-    Private Shared Sub AnswerBox(ParamArray buttons() As String)
-        Dim box = Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
-        For Each b In buttons
-            Dim button = b
-            OnDialog(Function(f) box() IsNot Nothing, Sub(f) box().Controls.OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = button).PerformClick())
-        Next
-    End Sub
-
     Private Shared Sub Click(c As Control)
         Raise(c, "OnClick", EventArgs.Empty)
     End Sub
@@ -96,7 +84,7 @@ Public Class ServicesTests
             Assert.True(collect.Running)
             Try
                 Tick(console)
-                AnswerBox("Yes", "Yes")
+                Answer("Yes", "Yes")
                 Click(console.sqlserver)
                 Click(console.postgresservice)
                 Assert.NotEqual(0, Service("MSSQL$APOLLOMED", "status"))
@@ -126,7 +114,7 @@ Public Class ServicesTests
             Tick(console)
             Assert.Equal("Multi PostGres Services Found", OnUi(Function() console.postgresservice.Text))
             ' A box here would mean no refusal: No leaves the service alone.
-            AnswerBox("No")
+            Answer("No")
             Click(console.postgresservice)
             Assert.Contains("More than 1 PostGres Service", CStr(OnUi(Function() Field(console, "errorslogged"))))
             Assert.True(other.Running)
@@ -134,7 +122,7 @@ Public Class ServicesTests
         Dim files = Practice("A12345", "Vision Surgery")
         files.Add("\Apollosoft\sqlsuite\vision.ini", "")
         Dim inps = StartConsole(files)
-        AnswerBox("No")
+        Answer("No")
         Click(inps.postgresservice)
         Assert.Contains("INPS vision install detected", CStr(OnUi(Function() Field(inps, "errorslogged"))))
     End Sub
@@ -153,12 +141,12 @@ Public Class ServicesTests
                          Assert.DoesNotContain("evmeriatelrono", listed)
                          console.tasksrunning.SelectedItem = "a3dataservices"
                      End Sub)
-                AnswerBox("Yes")
+                Answer("Yes")
                 Raise(console.tasksrunning, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
                 Assert.True(a3.WaitForExit(5000))
                 Assert.False(apemis.HasExited)
 
-                AnswerBox("Yes", "Yes")
+                Answer("Yes", "Yes")
                 Raise(console.tasksrunning, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
                 Assert.False(regulator.Running)
                 Assert.False(a3client.Running)
