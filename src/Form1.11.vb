@@ -258,6 +258,12 @@ Partial Public Class Form1
         End Try
     End Sub
 
+    Private Sub Timer3_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer3.Tick
+        If errorslogged <> "" Then
+            PictureBox25.Visible = True
+        End If
+    End Sub
+
     Private Sub Timer1_Tick_1(ByVal sender As Object, ByVal e As EventArgs) Handles Timer1.Tick
 
         ' Reset on every tick; the label changes only if a matching process is found in this

@@ -71,7 +71,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub PictureBox10_Click(sender As Object, e As EventArgs)
+    Private Sub PictureBox10_Click(sender As Object, e As EventArgs) Handles PictureBox11.Click
         Try
             Clipboard.Clear()
             Clipboard.SetText("PLACEHOLDER_CODE")
@@ -202,10 +202,11 @@ Partial Public Class Form1
     ''' Any state other than Stopped, pending states included, leads to Stop; only Stopped leads to
     ''' Start.
     ''' </summary>
-    Private Sub regulatorservice_Click_1(sender As Object, e As EventArgs) Handles regulatorservice.Click
+    Private Sub regulatorservice_Click_1(sender As Object, e As EventArgs) Handles regulatorservice.Click, letoservice.Click
         Try
             ServiceController2.MachineName = Environment.MachineName.ToString
             ServiceController2.ServiceName = "EvmeriaRegulator"
+            If sender Is letoservice Then ServiceController2.ServiceName = "Evmeria Leto"
             ServiceController2.Refresh()
             If ServiceController2.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then
                 Try
@@ -485,7 +486,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Label62_Click_1(sender As Object, e As EventArgs)
+    Private Sub Label62_Click_1(sender As Object, e As EventArgs) Handles Label74.Click
 
         Try
             Dim myProcessInfo As New ProcessStartInfo

@@ -545,11 +545,11 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub RepositorysToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub RepositorysToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles Label69.Click
         Process.Start("http://www.support-host.example/reposinst/")
     End Sub
 
-    Private Sub ToolStripMenuItem6_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem6_Click(sender As Object, e As EventArgs) Handles Label71.Click
         Try
 
 
@@ -564,7 +564,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles Label72.Click
         Try
             Process.Start("C:\")
         Catch ex As Exception

@@ -7,7 +7,7 @@ Imports System.Threading
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Sub stopalltasks_Click(sender As Object, e As EventArgs)
+    Private Sub stopalltasks_Click(sender As Object, e As EventArgs) Handles Button27.MouseUp
         If MsgBox("Do you wish to stop all Evmeria Services and Processes?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         Else

@@ -120,7 +120,7 @@ Partial Public Class Form1
         postgresdetails(postgresconnectinstring, "INSERT INTO apollosystems.hostorganisation(organisationid, organisation_name, organisation_code) VALUES ('1', '" + practicename.Text.Replace("'", "''") + "', '" + natcode.Text.Replace("'", "''") + "');")
     End Sub
 
-    Private Sub Label46_Click_1(sender As Object, e As EventArgs)
+    Private Sub Label46_Click_1(sender As Object, e As EventArgs) Handles Label73.Click
         Try
 
             remoteUri = "http://www.downloads.example/downloads/im1/SchemaReplacement-TPP.exe"
@@ -184,6 +184,15 @@ Partial Public Class Form1
     Private Sub custnumber_Click(sender As Object, e As EventArgs) Handles custnumber.Click
         Try
             Process.Start("C:\Apolloshared\Apollosoft")
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub im1exportlabel_Click(sender As Object, e As EventArgs) Handles im1exportlabel.Click
+        Try
+            Process.Start(exportpath)
         Catch ex As Exception
 
         End Try
