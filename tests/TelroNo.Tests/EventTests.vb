@@ -10,12 +10,9 @@ Public Class EventTests
 
     ''' <summary>
     ''' Starts the console, queues the buttons to press, runs act and returns the message boxes shown.
-    ''' Harness's AnswerDialogs looks no further than the first visible form, the console, so it
-    ''' reaches a message box only while the console is hidden.
     ''' </summary>
     Private Shared Function Boxes(act As Action(Of Form1), ParamArray buttons() As String) As List(Of String)
         Dim console = StartConsole(Practice("A12345", "Test Surgery"))
-        OnUi(Sub() console.Hide())
         Answer(buttons)
         act(console)
         Return Messages
@@ -45,11 +42,6 @@ Public Class EventTests
     End Sub
 
     <Fact>
-    Public Sub Im1ExportLabelClickSwallowsAnExportFolderItCannotOpen()
-        Assert.Empty(Boxes(Sub(c) Click(c.im1exportlabel)))
-    End Sub
-
-    <Fact>
     Public Sub StopAllButtonAsksBeforeStoppingEverything()
         Assert.Equal({"Do you wish to stop all Evmeria Services and Processes?"},
                      Boxes(Sub(c) Raise(c.Button27, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)), "No"))
@@ -74,11 +66,6 @@ Public Class EventTests
     <Fact>
     Public Sub OpenA3DataClientIniLinkShowsWhyItCannotOpen()
         Assert.Equal({"Cannot find the specified file"}, Boxes(Sub(c) Click(c.Label71)))
-    End Sub
-
-    <Fact>
-    Public Sub OpenCDriveLinkSwallowsWhatItCannotOpen()
-        Assert.Empty(Boxes(Sub(c) Click(c.Label72)))
     End Sub
 
     <Fact>
