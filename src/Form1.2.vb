@@ -538,6 +538,11 @@ Partial Public Class Form1
         End Try
 
     End Sub
+    Private Sub Button21_Click(sender As Object, e As EventArgs) Handles Button21.Click
+        If MsgBox("Do you wish to delete the EDTV2 database and create it empty?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            deleteandcreateedtv2()
+        End If
+    End Sub
     Public Sub returntoformstatus()
         Me.Text = natcode.Text & " - TelroNo Console"
         statustext.Text = practicename.Text

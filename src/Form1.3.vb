@@ -333,12 +333,7 @@ Partial Public Class Form1
 
                     notesgrid.Visible = True
                 Catch ex As Exception
-                    sqlservercombo.SelectedItem = "SourceConfiguration"
                 End Try
-
-                ' This selects only if a table of that name was loaded. Otherwise the current
-                ' selection stays as it is.
-                sqlservercombo.SelectedItem = "SourceConfiguration"
 
                 Try
                     ' Remove does nothing when the name is not present, so these lines also run
@@ -354,6 +349,11 @@ Partial Public Class Form1
                 Catch ex As Exception
 
                 End Try
+
+                ' This selects only if a table of that name was loaded. Otherwise the current
+                ' selection stays as it is. It comes after the removals: under Mono, removing an
+                ' item above the selection selects the removed item and loads its table.
+                sqlservercombo.SelectedItem = "SourceConfiguration"
 
             End If
 

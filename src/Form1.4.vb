@@ -153,9 +153,10 @@ Partial Public Class Form1
             Dim dtInserts As DataTable = tblSourceConfigtable.GetChanges
             If Not dtInserts Is Nothing Then
                 SourceConfigtable.Update(dtInserts)
+                ' The grid's table takes the saved values as its own, so a later save of the same
+                ' row is matched against what the database now holds.
+                tblSourceConfigtable.AcceptChanges()
             End If
-            ' The tables are reloaded after the update, so the grid shows what the database now
-            ' holds.
             Timer6.Start()
             sqlserverformloadscripts()
         Catch ex As Exception
