@@ -19,30 +19,10 @@ Public Class EdtTests
         Return CType(Field(console, "_notesgrid"), DataGridView)
     End Function
 
-    ''' <summary>
-    ''' Runs act on the console's thread and answers its message boxes with buttons, in order (then
-    ''' No, or the only button), keeping their texts in Messages. Harness's own answers stop at the
-    ''' first visible form, and Form1 comes before any box shown after Load.
-    ''' </summary>
+    ''' <summary>Runs act on the console's thread, answering its message boxes with buttons, in order.</summary>
     Private Shared Sub Answering(act As Action, ParamArray buttons() As String)
-        Dim queue As New Queue(Of String)(buttons)
-        Dim seen As New HashSet(Of Form)
-        OnUi(Sub()
-                 Using t As New Windows.Forms.Timer With {.Interval = 100}
-                     AddHandler t.Tick, Sub()
-                                            For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm" AndAlso seen.Add(f)).ToList()
-                                                Messages.Add(CStr(box.GetType().GetProperty("UIAMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
-                                                Dim all = box.Controls.OfType(Of Button).ToList()
-                                                Dim want = If(queue.Count > 0, queue.Dequeue(), "No")
-                                                Dim b = all.FirstOrDefault(Function(x) x.Text.Replace("&", "") = want)
-                                                If b Is Nothing Then b = all.First()
-                                                b.PerformClick()
-                                            Next
-                                        End Sub
-                     t.Start()
-                     act()
-                 End Using
-             End Sub)
+        Answer(buttons)
+        OnUi(act)
     End Sub
 
     Private Shared Function Png(i As Image) As String

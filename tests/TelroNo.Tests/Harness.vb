@@ -13,6 +13,7 @@ Public Module Harness
     Private ReadOnly answers As New List(Of Func(Of Form, Boolean))
     ''' <summary>The text of each message box shown, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
+    Private lastBox As Form
 
     ''' <summary>The folder the vendor web stand-in serves, laid out as host\path.</summary>
     Public WebRoot As String
@@ -130,7 +131,8 @@ Public Module Harness
             Dim isBox = f.GetType().Name = "MessageBoxForm"
             If isBox Then
                 Dim text = CStr(f.GetType().GetProperty("UIAMessage", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                If Messages.LastOrDefault() IsNot text Then Messages.Add(text)
+                If f IsNot lastBox Then Messages.Add(text)
+                lastBox = f
             End If
             Dim handled = False
             SyncLock answers
