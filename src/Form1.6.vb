@@ -249,7 +249,7 @@ Partial Public Class Form1
                 patientcounttable = "patient"
                 sqloutputspath = "C:\apolloshared\EvmeriaSoft\999IPSVISION\SQLOutputs\"
                 ' Vision IM1 uses port 5440; the other systems use 5432.
-                postgresconnectinstring = "Server=127.0.0.1;Port=5440;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Protocol=3;SSL=false;Pooling=true;MinPoolSize=1;MaxPoolSize=20;Encoding=UNICODE;Timeout=5;SslMode=Disable"
+                postgresconnectinstring = "Server=127.0.0.1;Port=5440;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Pooling=true;MinPoolSize=1;MaxPoolSize=20;Timeout=5;SslMode=Disable"
 
                 manifestfoundlabel.Visible = False
                 ' This depends on natcode, so readlogandinifiles must read the practice code
@@ -271,7 +271,7 @@ Partial Public Class Form1
                 postdatabasefound = "im1inps"
                 patientcounttable = "patient"
                 sqloutputspath = "C:\apolloshared\EvmeriaSoft\999IPSVISION\SQLOutputs\"
-                postgresconnectinstring = "Server=127.0.0.1;Port=5440;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Protocol=3;SSL=false;Pooling=true;MinPoolSize=1;MaxPoolSize=20;Encoding=UNICODE;Timeout=5;SslMode=Disable"
+                postgresconnectinstring = "Server=127.0.0.1;Port=5440;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Pooling=true;MinPoolSize=1;MaxPoolSize=20;Timeout=5;SslMode=Disable"
 
                 manifestfoundlabel.Visible = False
                 exportpath = "C:\InPSIM1Data\" & natcode.Text & "\"
@@ -314,13 +314,13 @@ Partial Public Class Form1
                             Dim portloc As Integer = line.IndexOf(";Port=")
                             Dim servername As String = line.Substring(servernameloc, portloc - servernameloc)
 
-                            postgresconnectinstring = "Server=" & servername & ";Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Protocol=3;SSL=false;Pooling=true;MinPoolSize=1;MaxPoolSize=20;Encoding=UNICODE;Timeout=5;SslMode=Disable"
+                            postgresconnectinstring = "Server=" & servername & ";Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Pooling=true;MinPoolSize=1;MaxPoolSize=20;Timeout=5;SslMode=Disable"
 
                         End If
                     Next
 
                 Else
-                    postgresconnectinstring = "Server=127.0.0.1;Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Protocol=3;SSL=false;Pooling=true;MinPoolSize=1;MaxPoolSize=20;Encoding=UNICODE;Timeout=15;SslMode=Disable"
+                    postgresconnectinstring = "Server=127.0.0.1;Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Pooling=true;MinPoolSize=1;MaxPoolSize=20;Timeout=15;SslMode=Disable"
 
                 End If
 
@@ -339,7 +339,7 @@ Partial Public Class Form1
                 clinsys.Text = "EMIS IM1"
                 postdatabasefound = "im1web"
                 patientcounttable = "Admin_Patient"
-                postgresconnectinstring = "Server=127.0.0.1;Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Protocol=3;SSL=false;Pooling=true;MinPoolSize=1;MaxPoolSize=20;Encoding=UNICODE;Timeout=15;SslMode=Disable"
+                postgresconnectinstring = "Server=127.0.0.1;Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Pooling=true;MinPoolSize=1;MaxPoolSize=20;Timeout=15;SslMode=Disable"
                 sqloutputspath = "C:\EvmeriaShared\EvmeriaSoft\999IM1WEB\SQLOutputs\"
                 im1exportlabel.Text = "IM1 Export"
                 manifestfoundlabel.Text = ""
@@ -357,7 +357,7 @@ Partial Public Class Form1
                 clinsys.Text = "EMIS IM1"
                 postdatabasefound = "im1web"
                 patientcounttable = "Admin_Patient"
-                postgresconnectinstring = "Server=127.0.0.1;Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Protocol=3;SSL=false;Pooling=true;MinPoolSize=1;MaxPoolSize=20;Encoding=UNICODE;Timeout=15;SslMode=Disable"
+                postgresconnectinstring = "Server=127.0.0.1;Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Pooling=true;MinPoolSize=1;MaxPoolSize=20;Timeout=15;SslMode=Disable"
                 sqloutputspath = "C:\EvmeriaShared\EvmeriaSoft\999IM1WEB\SQLOutputs\"
                 im1exportlabel.Text = "IM1 Export"
                 manifestfoundlabel.Text = ""
@@ -393,7 +393,7 @@ Partial Public Class Form1
                 clinsys.Text = "TPP IM1"
                 postdatabasefound = "im1tpp"
                 patientcounttable = "SRPatient"
-                postgresconnectinstring = "Server=127.0.0.1;Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Protocol=3;SSL=false;Pooling=true;MinPoolSize=1;MaxPoolSize=20;Encoding=UNICODE;Timeout=10;SslMode=Disable"
+                postgresconnectinstring = "Server=127.0.0.1;Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Pooling=true;MinPoolSize=1;MaxPoolSize=20;Timeout=10;SslMode=Disable"
             Catch ex As Exception
 
             End Try
