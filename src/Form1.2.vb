@@ -239,6 +239,7 @@ Partial Public Class Form1
             objSR2 = New System.IO.StreamReader(objResponse2.GetResponseStream())
 
             downloadlinksfound.Text = objSR2.ReadToEnd()
+            objResponse2.Close()
             Dim fileString2 As String = downloadlinksfound.Text
 
             ' Each branch starts again from fileString2, so when several system checks match, only
@@ -321,6 +322,10 @@ Partial Public Class Form1
         End Try
 
     End Sub
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        webservicecall()
+    End Sub
     Public Sub hideleto64bitstuff()
         Label65.Visible = True
         Label12.Visible = True
@@ -358,6 +363,7 @@ Partial Public Class Form1
             objResponse4 = objRequest4.GetResponse
             Dim reader2 = New StreamReader(objResponse4.GetResponseStream())
             FileString4 = reader2.ReadToEnd()
+            objResponse4.Close()
 
             readinfiles.Text = FileString4
 
