@@ -34,6 +34,7 @@ Public Class WebTests
         Dim console = StartConsole(Emis())
         File.Copy(GetType(Form1).Assembly.Location, "c:\apolloshared\EvmeriaIMUpdate-EMIS.exe")
         Dim version = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaIMUpdate-EMIS.exe").FileVersion
+        ' Load runs again once the update exe is in place: StartConsole writes text files only.
         For Each listed In {version, "9.9.9.9"}
             File.WriteAllText(Archive("latestversions.txt"), "EMIS IM1 " & listed & vbCrLf & "TPP Schema SRPatient,SRCode" & vbCrLf)
             Raise(console, "OnLoad", EventArgs.Empty)
@@ -52,7 +53,8 @@ Public Class WebTests
                      m.savefilebutton.PerformClick()
                  End Sub)
         Dialogs(console, Sub() Raise(console.PictureBox18, "OnClick", EventArgs.Empty))
-        ' Copy Info is pressed once the window is closed: the harness answers no dialog opened from its own action.
+        ' Copy Info is pressed once the window has closed: a message box opened while the harness
+        ' answers a dialog is never answered (its timer does not tick again meanwhile).
         Dim shown = OnUi(Function() m.TextBox1.Text)
         Dialogs(console, Sub() Raise(m.Button1, "OnClick", EventArgs.Empty))
         Dim copied = OnUi(Function() Clipboard.GetText())
@@ -82,6 +84,7 @@ Public Class WebTests
         Sparse("C:\Program Files\PostgreSQL/10", 1 << 30)
         Sparse("C:\EMISIM1Data\/A12345", 512 << 10)
         Sparse("C:\EMISIM1Data\/A12345/2024", 1 << 20)
+        ' Load runs again once the folders are in place: StartConsole writes text files only.
         Raise(console, "OnLoad", EventArgs.Empty)
         Assert.Equal("Size: 1.50 Gb", OnUi(Function() console.postgressize.Text))
         ' The export folder's size is shown by Timer1, which ticks every 5 s.
