@@ -13,7 +13,7 @@ Public Class WebTests
         Dim console = StartConsole(Emis())
         OnUi(Sub() Assert.Equal({"EvmeriaIMUpdate-EMIS.exe", "http://www.support-host.example/guide-32.pdf"}, console.ListBox3.Items.Cast(Of String)))
         Answer("Yes")
-        Dialogs(console, Sub() console.ListBox3.SelectedIndex = 0)
+        OnUi(Sub() console.ListBox3.SelectedIndex = 0)
         Assert.Equal(New Byte() {77, 90, 144, 0}, File.ReadAllBytes(Patch))
         Assert.Contains("Successfully downloaded: " & Patch, Messages)
     End Sub
@@ -24,7 +24,7 @@ Public Class WebTests
         Dim console = StartConsole(Emis())
         ' Set as getpostypass sets it: the LTE regulator exe would also make porttests probe an outside host.
         OnUi(Sub() GetType(Form1).GetField("LTEENABLED", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(console, True))
-        Dialogs(console, Sub() console.ListBox3.SelectedIndex = 0)
+        OnUi(Sub() console.ListBox3.SelectedIndex = 0)
         Assert.Equal({"This Patch is Not for LTE Solution.  No Need to run it."}, Messages)
         Assert.False(File.Exists(Patch))
     End Sub
@@ -52,11 +52,11 @@ Public Class WebTests
                      m = DirectCast(f, metrics)
                      m.savefilebutton.PerformClick()
                  End Sub)
-        Dialogs(console, Sub() Raise(console.PictureBox18, "OnClick", EventArgs.Empty))
+        OnUi(Sub() Raise(console.PictureBox18, "OnClick", EventArgs.Empty))
         ' Copy Info is pressed once the window has closed: a message box opened while the harness
         ' answers a dialog is never answered (its timer does not tick again meanwhile).
         Dim shown = OnUi(Function() m.TextBox1.Text)
-        Dialogs(console, Sub() Raise(m.Button1, "OnClick", EventArgs.Empty))
+        OnUi(Sub() Raise(m.Button1, "OnClick", EventArgs.Empty))
         Dim copied = OnUi(Function() Clipboard.GetText())
         Assert.Contains("Nat Code: A12345" & vbCrLf & "Prac Name: Test Surgery", shown)
         Assert.Contains("Public IP: 127.0.0.1" & vbCrLf, shown)
@@ -70,7 +70,7 @@ Public Class WebTests
         Dim console = StartConsole(Practice("A12345", "Test Surgery"))
         Dim log = Path.Combine(WebRoot, "reports.log")
         Dim before = If(File.Exists(log), File.ReadAllLines(log).Length, 0)
-        Dialogs(console, Sub() Raise(console.Button2, "OnClick", EventArgs.Empty))
+        OnUi(Sub() Raise(console.Button2, "OnClick", EventArgs.Empty))
         Assert.Empty(Messages)
         Dim report = File.ReadAllLines(log).Skip(before).Single().Split(CChar(vbTab))
         Assert.Equal({"A12345", "0", "PostGres Queries (SC)-System Unknown", "true"}, report.Take(4))
@@ -100,7 +100,7 @@ Public Class WebTests
         Dim console = StartConsole(Practice("A12345", "Test Surgery"))
         Dim errors = OnUi(Function() console.TextBox21.Text)
         Assert.NotEmpty(errors)
-        Dialogs(console, Sub() Raise(console.Button12, "OnClick", EventArgs.Empty))
+        OnUi(Sub() Raise(console.Button12, "OnClick", EventArgs.Empty))
         Assert.Equal({errors}, Messages)
     End Sub
 
@@ -108,23 +108,10 @@ Public Class WebTests
     Public Sub UserModeWritesTheStartupShortcuts()
         Dim console = StartConsole(Practice("A12345", "Test Surgery"))
         Answer("Yes")
-        Dialogs(console, Sub() console.ComboBox1.SelectedItem = "Change A3/A2 To User Mode")
+        OnUi(Sub() console.ComboBox1.SelectedItem = "Change A3/A2 To User Mode")
         Dim startup = "C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Startup\"
         Assert.Equal("TargetPath=\apollosoft\SQLSuite\A3DataClient.EXE" & vbCrLf & "WindowStyle=1" & vbCrLf, File.ReadAllText(startup & "A3DataClient.exe.lnk"))
         Assert.Equal("TargetPath=\apollosoft\A2\Client\A2Client.exe" & vbCrLf & "WindowStyle=1" & vbCrLf, File.ReadAllText(startup & "A2Client.exe.lnk"))
-    End Sub
-
-    ''' <summary>
-    ''' Runs a step that shows dialogs with Form1 hidden: Harness's timer looks only at the first
-    ''' visible form, which is Form1 while it shows, and so never reaches a dialog.
-    ''' </summary>
-    Private Sub Dialogs(console As Form1, act As Action)
-        OnUi(Sub() console.Visible = False)
-        Try
-            OnUi(act)
-        Finally
-            OnUi(Sub() console.Visible = True)
-        End Try
     End Sub
 
     ''' <summary>An EMIS IM1 practice.</summary>
