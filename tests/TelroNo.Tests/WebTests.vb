@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>The vendor web site's jobs, the folder sizes, Button12's errors and the user-mode shortcuts.</summary>
 Public Class WebTests
     Inherits ConsoleTest
@@ -21,9 +19,9 @@ Public Class WebTests
     <Fact>
     Public Sub LteInstallRefusesAnImUpdatePatch()
         File.WriteAllText(Archive("supportdownloads.txt"), "Update Patch=http://www.support-host.example/downloads/im1/archive/updatepatchexe")
-        Dim console = StartConsole(Emis())
-        ' Set as getpostypass sets it: the LTE regulator exe would also make porttests probe an outside host.
-        OnUi(Sub() GetType(Form1).GetField("LTEENABLED", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(console, True))
+        Dim files = Emis()
+        files.Add("C:\Program Files (x86)\Apollosoft\EDT\Evmeria.Orpheus.Service.Regulator.Lte.exe", "")
+        Dim console = StartConsole(files)
         OnUi(Sub() console.ListBox3.SelectedIndex = 0)
         Assert.Equal({"This Patch is Not for LTE Solution.  No Need to run it."}, Messages)
         Assert.False(File.Exists(Patch))
