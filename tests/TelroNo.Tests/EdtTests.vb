@@ -25,13 +25,6 @@ Public Class EdtTests
         OnUi(act)
     End Sub
 
-    Private Shared Function Png(i As Image) As String
-        Using ms As New MemoryStream()
-            i.Save(ms, Imaging.ImageFormat.Png)
-            Return Convert.ToBase64String(ms.ToArray())
-        End Using
-    End Function
-
     ''' <summary>A TPP practice (its loader dll), started once the first service check shows the instance running.</summary>
     Private Shared Function StartTpp() As Form1
         Dim files = Practice("A12345", "Test Surgery")

@@ -4,10 +4,6 @@ Imports System.Reflection
 Public Class EventTests
     Inherits ConsoleTest
 
-    Private Shared Sub Click(c As Control)
-        Raise(c, "OnClick", EventArgs.Empty)
-    End Sub
-
     ''' <summary>
     ''' Starts the console, queues the buttons to press, runs act and returns the message boxes shown.
     ''' </summary>

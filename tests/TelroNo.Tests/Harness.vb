@@ -212,6 +212,19 @@ Public Module Harness
             Return t
         End Using
     End Function
+
+    ''' <summary>An image's PNG bytes as text, to compare the image a control shows with a resource.</summary>
+    Public Function Png(image As Drawing.Image) As String
+        If image Is Nothing Then Return ""
+        Using m As New MemoryStream()
+            image.Save(m, Drawing.Imaging.ImageFormat.Png)
+            Return Convert.ToBase64String(m.ToArray())
+        End Using
+    End Function
+
+    Public Sub Click(c As Control)
+        Raise(c, "OnClick", EventArgs.Empty)
+    End Sub
 End Module
 
 ''' <summary>A test of the console: the console it started is disposed after it, without closing.</summary>

@@ -63,10 +63,7 @@ Public Class PostgresTests
     End Function
 
     Private Shared Function Green(img As Drawing.Image) As Boolean
-        Dim a As New MemoryStream, b As New MemoryStream
-        img?.Save(a, Drawing.Imaging.ImageFormat.Png)
-        TelroNo.My.Resources._20070211135919_Green_tick.Save(b, Drawing.Imaging.ImageFormat.Png)
-        Return a.ToArray().SequenceEqual(b.ToArray())
+        Return Png(img) = Png(TelroNo.My.Resources._20070211135919_Green_tick)
     End Function
 
     Private Shared Function Column(database As String, sql As String) As String()

@@ -10,10 +10,6 @@ Public Class ServicesTests
         OnUi(Sub() GetType(Timer).GetMethod("OnTick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(console.Timer1, {EventArgs.Empty}))
     End Sub
 
-    Private Shared Sub Click(c As Control)
-        Raise(c, "OnClick", EventArgs.Empty)
-    End Sub
-
     ''' <summary>Exit code of `service NAME action`.</summary>
     Private Shared Function Service(name As String, action As String) As Integer
         Using p = Process.Start(New ProcessStartInfo("service", """" & name & """ " & action) With {.UseShellExecute = False, .RedirectStandardOutput = True})

@@ -134,11 +134,4 @@ Public Class WebTests
             f.SetLength(size)
         End Using
     End Sub
-
-    Private Function Png(image As Drawing.Image) As Byte()
-        Using m As New MemoryStream()
-            image.Save(m, Drawing.Imaging.ImageFormat.Png)
-            Return m.ToArray()
-        End Using
-    End Function
 End Class
