@@ -54,11 +54,7 @@ Partial Public Class Form1
                         divider = 1048576
                     End If
 
-                    Dim fdate As String = FileObject.LastWriteTime.ToString
-                    ' LastWriteTime.ToString follows the current culture, and these fixed offsets
-                    ' assume "dd/MM/yyyy HH:mm:ss". Under another format they pick the wrong
-                    ' digits or throw. A throw leaves the Try, which ends the listing and skips
-                    ' the count label.
+                    Dim fdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss")
                     Dim lyear As String = fdate.Substring(6, 4)
                     Dim lmonth As String = fdate.Substring(3, 2)
                     Dim lday As String = fdate.Substring(0, 2)
@@ -135,7 +131,7 @@ Partial Public Class Form1
                             divider = 1048576
                         End If
 
-                        Dim rdate As String = FileObject.LastWriteTime.ToString
+                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss")
                         Dim rdateyear As String = rdate.Substring(6, 4)
                         Dim rdatemonth As String = rdate.Substring(3, 2)
                         Dim rdateday As String = rdate.Substring(0, 2)
@@ -193,7 +189,7 @@ Partial Public Class Form1
                             divider = 1048576
                         End If
 
-                        Dim rdate As String = FileObject.LastWriteTime.ToString
+                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss")
                         Dim rdateyear As String = rdate.Substring(6, 4)
                         Dim rdatemonth As String = rdate.Substring(3, 2)
                         Dim rdateday As String = rdate.Substring(0, 2)
@@ -247,7 +243,7 @@ Partial Public Class Form1
                             divider = 1048576
                         End If
 
-                        Dim rdate As String = FileObject.LastWriteTime.ToString
+                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss")
                         Dim rdateyear As String = rdate.Substring(6, 4)
                         Dim rdatemonth As String = rdate.Substring(3, 2)
                         Dim rdateday As String = rdate.Substring(0, 2)
