@@ -6,34 +6,6 @@ Public Class JobTests
     Inherits ConsoleTest
 
     Private Const Loader = "C:\Program Files (x86)\Apollosoft\EDT\Evmeria.Orpheus.IM1.", Leto = "\Apollosoft\sqlsuite\letoPostgresQL.ini"
-    Private Shared boxes As Windows.Forms.Timer
-
-    Public Sub New()
-        OnUi(Sub()
-                 If boxes IsNot Nothing Then Return
-                 boxes = New Windows.Forms.Timer With {.Interval = 100}
-                 AddHandler boxes.Tick, AddressOf AnswerBoxes
-                 boxes.Start()
-             End Sub)
-    End Sub
-
-    ''' <summary>Answers and records a message box over the console, which Harness.AnswerDialogs never reaches.</summary>
-    Private Shared Sub AnswerBoxes(sender As Object, e As EventArgs)
-        Dim shown = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.GetType().Name <> "Form2").ToList()
-        Dim box = shown.FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
-        If box Is Nothing OrElse box Is shown.First() Then Return
-        Dim text = CStr(box.GetType().GetProperty("UIAMessage", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
-        If Messages.LastOrDefault() IsNot text Then Messages.Add(text)
-        Dim answers = CType(GetType(Harness).GetField("answers", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), List(Of Func(Of Form, Boolean)))
-        SyncLock answers
-            If answers.Count > 0 AndAlso answers(0)(box) Then
-                answers.RemoveAt(0)
-                Return
-            End If
-        End SyncLock
-        Dim buttons = box.Controls.OfType(Of Button).ToList()
-        Call If(buttons.FirstOrDefault(Function(b) b.Text = "No"), buttons.First()).PerformClick()
-    End Sub
 
     ''' <summary>The practice A12345 and more files: name, text, name, text...</summary>
     Private Shared Function Files(ParamArray more() As String) As Dictionary(Of String, String)
@@ -43,15 +15,6 @@ Public Class JobTests
         Next
         Return all
     End Function
-
-    Private Shared Function IsTick(img As Image) As Boolean
-        Dim tick = TelroNo.My.Resources.Resources._20070211135919_Green_tick, b = CType(img, Bitmap)
-        Return Enumerable.Range(0, 256).All(Function(i) b.GetPixel(i Mod 16, i \ 16) = tick.GetPixel(i Mod 16, i \ 16))
-    End Function
-
-    Private Shared Sub Click(c As Control)
-        Raise(c, "OnClick", EventArgs.Empty)
-    End Sub
 
     Private Shared Function Logged(console As Form1) As String
         Return CStr(OnUi(Function() Field(console, "errorslogged")))
@@ -116,7 +79,8 @@ Public Class JobTests
                               {console.clinsys.Text, Field(console, "postdatabasefound"), Field(console, "exportpath"), Field(console, "sqloutputspath")})
                  Assert.Equal({"B54321", "Other Surgery", "Customer Id: 123", "A3 Connection OK"},
                               {console.natcode.Text, console.practicename.Text, console.custnumber.Text, console.A3details.Text})
-                 Assert.True(IsTick(console.custnumberpic.Image) AndAlso IsTick(console.a3dattick.Image))
+                 Assert.Equal(Png(TelroNo.My.Resources._20070211135919_Green_tick), Png(console.custnumberpic.Image))
+                 Assert.Equal(Png(TelroNo.My.Resources._20070211135919_Green_tick), Png(console.a3dattick.Image))
              End Sub)
         Assert.Equal({"[Settings]", "BlockSize=32768"}, File.ReadAllLines("\Apollosoft\A2Client.INI"))
 
