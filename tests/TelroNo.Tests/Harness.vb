@@ -233,6 +233,9 @@ Public MustInherit Class ConsoleTest
 
     Public Sub Dispose() Implements IDisposable.Dispose
         OnUi(Sub() TelroNo.My.MyProject.Forms.Form1 = Nothing)
+        ' A test that stopped and started a server leaves dead connections in the pools.
+        Data.SqlClient.SqlConnection.ClearAllPools()
+        Npgsql.NpgsqlConnection.ClearAllPools()
     End Sub
 End Class
 
