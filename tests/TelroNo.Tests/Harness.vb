@@ -225,6 +225,11 @@ Public Module Harness
     Public Sub Click(c As Control)
         Raise(c, "OnClick", EventArgs.Empty)
     End Sub
+
+    ''' <summary>The warnings the console has collected (its errorslogged).</summary>
+    Public Function Warnings(console As Form1) As String
+        Return OnUi(Function() CStr(Field(console, "errorslogged")))
+    End Function
 End Module
 
 ''' <summary>A test of the console: the console it started is disposed after it, without closing.</summary>

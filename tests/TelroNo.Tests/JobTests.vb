@@ -16,10 +16,6 @@ Public Class JobTests
         Return all
     End Function
 
-    Private Shared Function Logged(console As Form1) As String
-        Return CStr(OnUi(Function() Field(console, "errorslogged")))
-    End Function
-
     Private Shared Function Rows(lv As ListView) As String()
         ' A file in the folder "...\" is "...\/name" on this host, so its name shows after a "/".
         Return lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(0).Text & " " & i.SubItems(1).Text.TrimStart("/"c) & " " & i.SubItems(2).Text).ToArray()
@@ -91,7 +87,7 @@ Public Class JobTests
         Click(console.PictureBox2)
         Assert.Contains("SQShosts.ini does not contain Practice Code: B54321" & vbCrLf & "Do you wish to correct this?", Messages)
         Assert.Equal("[B54321]" & vbCrLf & "PracticeName=Other Surgery" & vbCrLf & "Alias=LetoPostGreSQL", File.ReadAllText("C:\windows\sqshosts.ini"))
-        Assert.Contains("Needs to have the line datestyle = 'iso, dmy'", Logged(console))
+        Assert.Contains("Needs to have the line datestyle = 'iso, dmy'", Warnings(console))
     End Sub
 
     <Theory>
@@ -112,15 +108,15 @@ Public Class JobTests
     <Fact>
     Public Sub WarningsShowTheLoggedProblemsAndRefreshReloadsThePage()
         Dim console = StartConsole(Practice("A1234", "Short Code Surgery"))
-        Assert.Contains("Nat Code not 6 characters", Logged(console))
+        Assert.Contains("Nat Code not 6 characters", Warnings(console))
         OnUi(Sub() Assert.True(console.PictureBox25.Visible))
         Click(console.PictureBox25)
-        Assert.Equal(Logged(console), Messages.Last())
+        Assert.Equal(Warnings(console), Messages.Last())
 
         File.WriteAllText("C:\EvmeriaShared\EvmeriaSoft\Evmeria.ini", "Practice Code=A12345" & vbCrLf & "Practice Name=Fixed Surgery" & vbCrLf)
         Click(console.PictureBox2)
         OnUi(Sub() Assert.Equal("Fixed Surgery", console.practicename.Text))
-        Assert.DoesNotContain("Nat Code", Logged(console))
+        Assert.DoesNotContain("Nat Code", Warnings(console))
     End Sub
 
     <Fact>
@@ -153,7 +149,7 @@ Public Class JobTests
         OnUi(Sub() Assert.Equal({"Loaded Today: 2", "Speed: 1.50 secs"}, {console.patientstoday.Text, console.speedtoday.Text}))
         Click(console.PictureBox6)
         For Each warning In {" - File Decryption Error Found", " - PR_GUID Column not created", " - Firewall Issue found"}
-            Assert.Contains(warning, Logged(console))
+            Assert.Contains(warning, Warnings(console))
         Next
     End Sub
 
@@ -203,7 +199,7 @@ Public Class JobTests
                  End Sub)
         OnUi(Sub() console.Close())
         Assert.Contains("NAT CODE NOT 6 CHARACTERS", shown(0))
-        Assert.Equal({Logged(console).ToUpper, "A1234", "Exit Surgery"}, shown)
+        Assert.Equal({Warnings(console).ToUpper, "A1234", "Exit Surgery"}, shown)
         OnUi(Sub() Assert.True(console.Visible))
     End Sub
 

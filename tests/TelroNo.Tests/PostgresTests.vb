@@ -70,10 +70,6 @@ Public Class PostgresTests
         Return Pg(database, sql).Rows.Cast(Of Data.DataRow).Select(Function(r) r(0).ToString()).ToArray()
     End Function
 
-    Private Shared Function Errors(console As Form1) As String
-        Return OnUi(Function() CStr(Field(console, "errorslogged")))
-    End Function
-
     <Fact>
     Public Sub TppPracticeChecksReadIm1tpp()
         Dim console = StartConsole(Tpp(Passwords & "('evmeria', 'x', '2099-12-31');" &
@@ -90,10 +86,10 @@ Public Class PostgresTests
                  Assert.Equal("Last Data: 12/01/2024 10:00:00", console.Label9.Text)
                  Assert.Equal("OptOut Found: 2", console.optoutlabel.Text)
              End Sub)
-        Assert.DoesNotContain("SNOMEDCode", Errors(console))
+        Assert.DoesNotContain("SNOMEDCode", Warnings(console))
 
         console = StartConsole(Tpp("ALTER TABLE im1tpp.""SRCode"" DROP COLUMN ""SNOMEDCode""; INSERT INTO im1tpp.loadedtables VALUES ('SRCode', '2024-12-01 10:00', false);"))
-        Assert.Contains("SNOMEDCode Column is missing", Errors(console))
+        Assert.Contains("SNOMEDCode Column is missing", Warnings(console))
         OnUi(Sub() Assert.Equal("Full Bulk Not Loaded", console.Label13.Text))
     End Sub
 
@@ -107,14 +103,14 @@ Public Class PostgresTests
                  Assert.True(Green(console.reportflagpic.Image))
                  Assert.Equal("Last Data: 12/01/2024 10:00:00", console.Label9.Text)
              End Sub)
-        Assert.Contains("ACRWEB\PRACTICE table does not contain Nat Code", Errors(console))
+        Assert.Contains("ACRWEB\PRACTICE table does not contain Nat Code", Warnings(console))
     End Sub
 
     <Fact>
     Public Sub HostOrganisationCheckWarnsOfAnotherCodeAndOfSeveral()
         Dim console = StartConsole(Tpp("INSERT INTO apollosystems.hostorganisation VALUES (1, 'Test Surgery', 'A12345'), (2, 'Other', 'B99999');"))
-        Assert.Contains("Multiple Host Organisations Found!", Errors(console))
-        Assert.Contains("NatCode in Aputilityconfig and HostOrganisation table do not match!", Errors(console))
+        Assert.Contains("Multiple Host Organisations Found!", Warnings(console))
+        Assert.Contains("NatCode in Aputilityconfig and HostOrganisation table do not match!", Warnings(console))
     End Sub
 
     <Fact>

@@ -112,7 +112,7 @@ Public Class ServicesTests
             ' A box here would mean no refusal: No leaves the service alone.
             Answer("No")
             Click(console.postgresservice)
-            Assert.Contains("More than 1 PostGres Service", CStr(OnUi(Function() Field(console, "errorslogged"))))
+            Assert.Contains("More than 1 PostGres Service", Warnings(console))
             Assert.True(other.Running)
         End Using
         Dim files = Practice("A12345", "Vision Surgery")
@@ -120,7 +120,7 @@ Public Class ServicesTests
         Dim inps = StartConsole(files)
         Answer("No")
         Click(inps.postgresservice)
-        Assert.Contains("INPS vision install detected", CStr(OnUi(Function() Field(inps, "errorslogged"))))
+        Assert.Contains("INPS vision install detected", Warnings(inps))
     End Sub
 
     <Fact>
