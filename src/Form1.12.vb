@@ -106,13 +106,13 @@ Partial Public Class Form1
                 fileselected.Text = progfilepath.Text & "Apollosoft\A3\Practice1\LogFiles\A3DataClient.LOG"
             End If
             If ComboBoxini.Text = "Evmeria.ini" Then
-                fileselected.Text = "C:\apolloshared\apollosoft\evmeria.ini"
+                fileselected.Text = "C:\EvmeriaShared\EvmeriaSoft\Evmeria.ini"
             End If
             If ComboBoxini.Text = "EvmeriaIMUpdate.log" Then
                 fileselected.Text = "C:\apolloshared\EvmeriaIMUpdate.log"
             End If
             If ComboBoxini.Text = "ApUtilityConfig.ini" Then
-                fileselected.Text = "C:\apolloshared\apollosoft\aputilityconfig.ini"
+                fileselected.Text = "C:\EvmeriaShared\EvmeriaSoft\ApUtilityConfig.INI"
             End If
             If ComboBoxini.Text = "SQSHosts.ini" Then
                 fileselected.Text = "C:\windows\sqshosts.ini"
@@ -440,7 +440,7 @@ Partial Public Class Form1
             ' and rewritten.
             Threading.Thread.Sleep(2000)
             Try
-                Dim iniText As New System.IO.StreamReader(progfilepath.Text & "EvmeriaSoft\A3\Practice1\a3dataclient.ini")
+                Dim iniText As New System.IO.StreamReader(progfilepath.Text & "Apollosoft\A3\Practice1\A3DataClient.INI")
                 TextBox12.Text = iniText.ReadToEnd
                 iniText.Close()
 
@@ -454,7 +454,7 @@ Partial Public Class Form1
 
             End Try
             Try
-                Dim writefile As New StreamWriter(progfilepath.Text & "EvmeriaSoft\A3\Practice1\a3dataclient.ini")
+                Dim writefile As New StreamWriter(progfilepath.Text & "Apollosoft\A3\Practice1\A3DataClient.INI")
                 writefile.Write(a3inifile)
                 writefile.Close()
             Catch ex As Exception

@@ -566,7 +566,7 @@ Partial Public Class Form1
 
             ' progfilepath.Text must end with a path separator, because the relative path is
             ' appended directly.
-            Process.Start(progfilepath.Text & "EvmeriaSoft\A3\Practice1\a3dataclient.ini")
+            Process.Start(progfilepath.Text & "Apollosoft\A3\Practice1\A3DataClient.INI")
 
         Catch ex As Exception
             MsgBox(ex.Message)

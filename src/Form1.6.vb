@@ -556,6 +556,9 @@ Partial Public Class Form1
                             End Try
                         Next
                         readinfiles.AppendText("DNS Address :" & ipproperties.DnsAddresses.ToString & System.Environment.NewLine)
+                        For Each gateway As Net.NetworkInformation.GatewayIPAddressInformation In gateways
+                            gatewaypracip.Text = gateway.Address.ToString
+                        Next
 
                     End If
 

@@ -397,7 +397,7 @@ Partial Public Class Form1
         letotimer.Stop()
 
         Try
-            If File.Exists("C:\Leto Install\EvmeriaLetoSetup.msi") Then
+            If File.Exists("C:\Leto Install\ApolloLetoSetup.msi") Then
                 oneinstallationpackage.Visible = True
             End If
         Catch ex As Exception
@@ -633,7 +633,7 @@ Partial Public Class Form1
             Dim ATDSstart As New System.Diagnostics.ProcessStartInfo
             Dim ATDS As New Process
             ATDSstart.UseShellExecute = True
-            ATDSstart.FileName = "C:\Leto Install\Evmeria.ini.Creator.exe"
+            ATDSstart.FileName = "C:\Leto Install\Apollo.ini.Creator.exe"
             ATDSstart.WindowStyle = ProcessWindowStyle.Normal
             ' If the elevation prompt is declined, Process.Start throws and the message is shown.
             ATDSstart.Verb = "runas"

@@ -705,6 +705,8 @@ Partial Class Form1
         '
         'passwordtick
         '
+        Me.passwordtick.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.passwordtick.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.passwordtick.Location = New System.Drawing.Point(624, 10)
         Me.passwordtick.Name = "passwordtick"
         Me.passwordtick.Size = New System.Drawing.Size(20, 20)
@@ -1266,9 +1268,9 @@ Partial Class Form1
         '
         'notesgrid
         '
-        Me.notesgrid.Location = New System.Drawing.Point(10, 40)
+        Me.notesgrid.Location = New System.Drawing.Point(10, 106)
         Me.notesgrid.Name = "notesgrid"
-        Me.notesgrid.Size = New System.Drawing.Size(970, 320)
+        Me.notesgrid.Size = New System.Drawing.Size(970, 258)
         Me.notesgrid.TabIndex = 9
         '
         'sqlserverdatagrid
@@ -1333,6 +1335,8 @@ Partial Class Form1
         '
         'oneinstallationpackage
         '
+        Me.oneinstallationpackage.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.oneinstallationpackage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.oneinstallationpackage.Location = New System.Drawing.Point(314, 10)
         Me.oneinstallationpackage.Name = "oneinstallationpackage"
         Me.oneinstallationpackage.Size = New System.Drawing.Size(20, 20)
@@ -1348,6 +1352,8 @@ Partial Class Form1
         '
         'twoapolloini
         '
+        Me.twoapolloini.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.twoapolloini.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.twoapolloini.Location = New System.Drawing.Point(314, 36)
         Me.twoapolloini.Name = "twoapolloini"
         Me.twoapolloini.Size = New System.Drawing.Size(20, 20)
@@ -1363,6 +1369,8 @@ Partial Class Form1
         '
         'foursqlsuite
         '
+        Me.foursqlsuite.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.foursqlsuite.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.foursqlsuite.Location = New System.Drawing.Point(314, 62)
         Me.foursqlsuite.Name = "foursqlsuite"
         Me.foursqlsuite.Size = New System.Drawing.Size(20, 20)
@@ -1378,6 +1386,8 @@ Partial Class Form1
         '
         'fourapolloleto
         '
+        Me.fourapolloleto.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.fourapolloleto.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.fourapolloleto.Location = New System.Drawing.Point(314, 88)
         Me.fourapolloleto.Name = "fourapolloleto"
         Me.fourapolloleto.Size = New System.Drawing.Size(20, 20)
@@ -1393,6 +1403,8 @@ Partial Class Form1
         '
         'fivea3configuration
         '
+        Me.fivea3configuration.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.fivea3configuration.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.fivea3configuration.Location = New System.Drawing.Point(314, 114)
         Me.fivea3configuration.Name = "fivea3configuration"
         Me.fivea3configuration.Size = New System.Drawing.Size(20, 20)
@@ -1408,6 +1420,8 @@ Partial Class Form1
         '
         'postconftick
         '
+        Me.postconftick.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.postconftick.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.postconftick.Location = New System.Drawing.Point(314, 140)
         Me.postconftick.Name = "postconftick"
         Me.postconftick.Size = New System.Drawing.Size(20, 20)
@@ -1423,6 +1437,8 @@ Partial Class Form1
         '
         'sqlsuiteopened
         '
+        Me.sqlsuiteopened.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.sqlsuiteopened.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.sqlsuiteopened.Location = New System.Drawing.Point(314, 166)
         Me.sqlsuiteopened.Name = "sqlsuiteopened"
         Me.sqlsuiteopened.Size = New System.Drawing.Size(20, 20)
@@ -1438,6 +1454,8 @@ Partial Class Form1
         '
         'sqlupgradedtick
         '
+        Me.sqlupgradedtick.Image = Global.TelroNo.My.Resources.Resources._20070211135919_Green_tick
+        Me.sqlupgradedtick.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
         Me.sqlupgradedtick.Location = New System.Drawing.Point(314, 192)
         Me.sqlupgradedtick.Name = "sqlupgradedtick"
         Me.sqlupgradedtick.Size = New System.Drawing.Size(20, 20)

@@ -107,6 +107,7 @@ Public Class EdtTests
                  console.filterlog.SelectedItem = "Manual SQL"
              End Sub)
         Assert.Equal("6:LightCoral", LogRows(console))
+        OnUi(Sub() Assert.True(console.TextBox11.Visible AndAlso Not console.TextBox11.Bounds.IntersectsWith(Notes(console).Bounds)))
         Answering(Sub() console.filterlog.SelectedItem = "Clear Regulator Log", "Yes")
         Assert.Equal(0, Edt("SELECT * FROM RegulatorLog").Rows.Count)
         Assert.Equal("", LogRows(console))

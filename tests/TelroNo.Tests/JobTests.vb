@@ -24,12 +24,16 @@ Public Class JobTests
     <Fact>
     Public Sub FilesPageLoadsSavesAndBrowsesTheChosenFile()
         Dim ini = "\Apollosoft\A3\Practice1\A3DataClient.INI"
-        Dim console = StartConsole(Files(ini, "A=1" & vbCrLf & "PollServerMinutes=360"))
+        Dim console = StartConsole(Files(ini, "A=1" & vbCrLf & "PollServerMinutes=360", "C:\EvmeriaShared\EvmeriaSoft\ApUtilityConfig.INI", "Login=APCUST123"))
         OnUi(Sub()
                  console.Button6.PerformClick()
                  Assert.Equal("A=1" & vbCrLf & "PollServerMinutes=360", console.TextBox2.Text)
                  console.ComboBoxini.SelectedItem = "EvmeriaIMUpdate.log"
                  Assert.Equal("File Not Found!", console.TextBox2.Text)
+                 console.ComboBoxini.SelectedItem = "Evmeria.ini"
+                 Assert.StartsWith("Practice Code=A12345", console.TextBox2.Text)
+                 console.ComboBoxini.SelectedItem = "ApUtilityConfig.ini"
+                 Assert.Equal("Login=APCUST123", console.TextBox2.Text)
                  console.ComboBoxini.SelectedItem = "A3DataClient.ini"
              End Sub)
         Answer("Yes")
@@ -155,7 +159,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub A3DetailsDoubleClickSetsTheNextConnectionFiveMinutesAhead()
-        Dim ini = "\EvmeriaSoft\A3\Practice1\a3dataclient.ini"
+        Dim ini = "\Apollosoft\A3\Practice1\A3DataClient.INI"
         Dim console = StartConsole(Files(ini, "A=1" & vbCrLf & "NextConnection=01/01/2020 00:00:00" & vbCrLf & "B=2"))
         Answer("Yes")
         Raise(console.A3details, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
@@ -204,8 +208,12 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub InstallPageShowsTheChosenSystemsSteps()
-        Dim console = StartConsole(Files("C:\Leto Install\EvmeriaLetoSetup.msi", "", "\Apollosoft\SQLSuite\appremsqlsuite.exe", ""))
+    Public Sub InstallPageShowsTheChosenSystemsStepsAndRunsTheIniCreator()
+        Dim console = StartConsole(Files("C:\Leto Install\ApolloLetoSetup.msi", "", "\Apollosoft\SQLSuite\appremsqlsuite.exe", ""))
+        ' Mono starts "C:\Leto Install\x" as "/Leto Install/x", so step 1's creator is put there.
+        Directory.CreateDirectory("/Leto Install")
+        File.WriteAllText("/Leto Install/Apollo.ini.Creator.exe", "#!/bin/sh" & vbLf & "touch creator-ran" & vbLf)
+        Process.Start("chmod", "+x ""/Leto Install/Apollo.ini.Creator.exe""").WaitForExit()
         Click(console.Label39)
         Assert.Contains("No Install System Selected.   Please Choose on Left hand side!", Messages)
         OnUi(Sub()
@@ -217,6 +225,16 @@ Public Class JobTests
                  console.ComboBox4.SelectedItem = "TPP LTE"
                  Assert.Equal({False, True}, {console.letoinstallpanel.Visible, console.Panel1.Visible})
                  Assert.Equal("TPP LTE", console.Label43.Text)
+                 Assert.All({console.passwordtick, console.oneinstallationpackage, console.twoapolloini, console.foursqlsuite, console.fourapolloleto,
+                             console.fivea3configuration, console.postconftick, console.sqlsuiteopened, console.sqlupgradedtick},
+                            Sub(tick) Assert.Equal(Png(TelroNo.My.Resources._20070211135919_Green_tick), Png(tick.Image)))
              End Sub)
+        Click(console.createapolloini)
+        For i = 1 To 50
+            If File.Exists("creator-ran") Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Directory.Delete("/Leto Install", True)
+        Assert.True(File.Exists("creator-ran"))
     End Sub
 End Class

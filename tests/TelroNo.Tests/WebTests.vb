@@ -57,7 +57,7 @@ Public Class WebTests
         OnUi(Sub() Raise(m.Button1, "OnClick", EventArgs.Empty))
         Dim copied = OnUi(Function() Clipboard.GetText())
         Assert.Contains("Nat Code: A12345" & vbCrLf & "Prac Name: Test Surgery", shown)
-        Assert.Contains("Public IP: 127.0.0.1" & vbCrLf, shown)
+        Assert.Contains("N3 IP: " & Gateway() & vbCrLf & "Public IP: 127.0.0.1" & vbCrLf, shown)
         Assert.Contains("Logged In For: ", shown)
         Assert.Equal(shown, copied)
         Assert.Equal({"Copied to your Clipboard"}, Messages)
@@ -72,7 +72,7 @@ Public Class WebTests
         Assert.Empty(Messages)
         Dim report = File.ReadAllLines(log).Skip(before).Single().Split(CChar(vbTab))
         Assert.Equal({"A12345", "0", "PostGres Queries (SC)-System Unknown", "true"}, report.Take(4))
-        Assert.StartsWith("[IP ", report(4))
+        Assert.StartsWith("[IP " & Gateway() & "] ", report(4))
     End Sub
 
     <Fact>
@@ -111,6 +111,12 @@ Public Class WebTests
         Assert.Equal("TargetPath=\apollosoft\SQLSuite\A3DataClient.EXE" & vbCrLf & "WindowStyle=1" & vbCrLf, File.ReadAllText(startup & "A3DataClient.exe.lnk"))
         Assert.Equal("TargetPath=\apollosoft\A2\Client\A2Client.exe" & vbCrLf & "WindowStyle=1" & vbCrLf, File.ReadAllText(startup & "A2Client.exe.lnk"))
     End Sub
+
+    ''' <summary>This host's default gateway, from the kernel's routing table.</summary>
+    Private Shared Function Gateway() As String
+        Dim route = File.ReadAllLines("/proc/net/route").Select(Function(l) l.Split({" "c, CChar(vbTab)}, StringSplitOptions.RemoveEmptyEntries)).First(Function(f) f(1) = "00000000")
+        Return New Net.IPAddress(Convert.ToUInt32(route(2), 16)).ToString()
+    End Function
 
     ''' <summary>An EMIS IM1 practice.</summary>
     Private Function Emis() As Dictionary(Of String, String)
