@@ -30,10 +30,7 @@ Public Class EdtTests
         Dim files = Practice("A12345", "Test Surgery")
         files.Add("C:\Program Files (x86)\Apollosoft\EDT\Evmeria.Orpheus.IM1.TPP.BulkDataLoader.dll", "")
         Dim console = StartConsole(files)
-        For i = 1 To 100
-            If OnUi(Function() console.sqlserver.Text.Contains("Running")) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
+        WaitFor(Function() OnUi(Function() console.sqlserver.Text.Contains("Running")), 10)
         Return console
     End Function
 

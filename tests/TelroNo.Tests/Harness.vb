@@ -222,6 +222,14 @@ Public Module Harness
         End Using
     End Function
 
+    ''' <summary>Waits, checking every 0.1 s, until done is true or the seconds have passed.</summary>
+    Public Sub WaitFor(done As Func(Of Boolean), seconds As Integer)
+        For i = 1 To seconds * 10
+            If done() Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+    End Sub
+
     Public Sub Click(c As Control)
         Raise(c, "OnClick", EventArgs.Empty)
     End Sub

@@ -146,10 +146,7 @@ Public Class JobTests
             "\evmeria medical systems ltd\apolloleto\logs\" & Now.ToString("yyyyMMdd") & "_LETO_LOG_File.txt",
             "Loaded files: 3 Elapsed ms: 1000ms. " & vbCrLf & "Loaded files: 2 Elapsed ms: 2000ms. " & vbCrLf &
             "File 7 cannot be decrypted" & vbCrLf & "Column PR_GUID does not exist" & vbCrLf & "There was no endpoint listening" & vbCrLf))
-        For i = 1 To 50
-            If OnUi(Function() console.patientstoday.Text) = "Loaded Today: 2" Then Exit For
-            Threading.Thread.Sleep(200)
-        Next
+        WaitFor(Function() OnUi(Function() console.patientstoday.Text) = "Loaded Today: 2", 10)
         OnUi(Sub() Assert.Equal({"Loaded Today: 2", "Speed: 1.50 secs"}, {console.patientstoday.Text, console.speedtoday.Text}))
         Click(console.PictureBox6)
         For Each warning In {" - File Decryption Error Found", " - PR_GUID Column not created", " - Firewall Issue found"}
@@ -230,10 +227,7 @@ Public Class JobTests
                             Sub(tick) Assert.Equal(Png(TelroNo.My.Resources._20070211135919_Green_tick), Png(tick.Image)))
              End Sub)
         Click(console.createapolloini)
-        For i = 1 To 50
-            If File.Exists("creator-ran") Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
+        WaitFor(Function() File.Exists("creator-ran"), 5)
         Directory.Delete("/Leto Install", True)
         Assert.True(File.Exists("creator-ran"))
     End Sub

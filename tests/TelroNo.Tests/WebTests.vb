@@ -86,10 +86,7 @@ Public Class WebTests
         Raise(console, "OnLoad", EventArgs.Empty)
         Assert.Equal("Size: 1.50 Gb", OnUi(Function() console.postgressize.Text))
         ' The export folder's size is shown by Timer1, which ticks every 5 s.
-        For i = 1 To 100
-            If OnUi(Function() console.extractsfolder.Text) <> "Size Not Found" Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
+        WaitFor(Function() OnUi(Function() console.extractsfolder.Text) <> "Size Not Found", 10)
         Assert.Equal("Size: 1.50 MB", OnUi(Function() console.extractsfolder.Text))
     End Sub
 
