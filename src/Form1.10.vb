@@ -35,7 +35,7 @@ Partial Public Class Form1
                         Dim sstring As String = My.Resources.CREATE_AND_POPULATE_IM1TPP
                         File.WriteAllText("C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql", sstring)
                     Catch ex As Exception
-
+                        MsgBox(ex.Message)
                     End Try
 
                     Threading.Thread.Sleep(3000)
@@ -54,6 +54,7 @@ Partial Public Class Form1
                         If File.Exists("C:\Program Files\PostgreSQL\9.4\bin\psql.exe") Then : postgresexelocation = "C:\Program Files\PostgreSQL\9.4\bin\psql.exe" : End If
                         If File.Exists("C:\Program Files (x86)\PostgreSQL\9.4\bin\psql.exe") Then : postgresexelocation = "C:\Program Files (x86)\PostgreSQL\9.4\bin\psql.exe" : End If
                         If File.Exists("C:\Program Files\PostgreSQL\10\bin\psql.exe") Then : postgresexelocation = "C:\Program Files\PostgreSQL\10\bin\psql.exe" : End If
+                        If postgresexelocation = "" Then Throw New FileNotFoundException("psql.exe not found under C:\Program Files\PostgreSQL")
 
                         Dim su As New Process
                         Dim suinfo As New ProcessStartInfo
@@ -120,6 +121,7 @@ Partial Public Class Form1
                         MsgBox(ex.Message)
 
                     End Try
+                    Shell("SC START " & Chr(34) & "Evmeria Leto" & Chr(34), vbHide)
 
                 End If
             Else
@@ -241,6 +243,7 @@ Partial Public Class Form1
         If String.IsNullOrWhiteSpace(_BULKLOADDATABASEPASSWORD) Then
 
             '' check localhost edt database for encrypted password
+            edtv2valuefound = ""
             edtv2result = updateedtv2sql("select isnull((SELECT top 1 Value FROM [EDTV2].[dbo].[SourceConfiguration] WHERE Name = 'BULKLOADDATABASEPASSWORD'),(SELECT top 1 Value FROM [EDTV2].[dbo].[SourceConfiguration] WHERE Name = 'BULKLOADDATABASEPASSWORDPOSTGRES'))")
             _BULKLOADDATABASEPASSWORD = edtv2valuefound
 
@@ -261,7 +264,7 @@ Partial Public Class Form1
             Return _pgPassword
         Catch ex As Exception
 
-            postgrespassword = "PG_PASSWORD_PLACEHOLDER" '  just use plain text
+            Return "PG_PASSWORD_PLACEHOLDER" '  just use plain text
 
         End Try
 
@@ -317,7 +320,7 @@ GoNext:
                 sqlserverstringpassword.Text = "Data Source=.\APOLLOMED;Initial Catalog=master;user id=sa;password=" & backupsqlpassword & ";Connection Timeout=5"
             End If
         Else
-            sqlserverstringpassword.Text = "Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=SA_PASSWORD_PLACEHOLDER;Connection Timeout=5"
+            sqlserverstringpassword.Text = "Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=" & My.Settings.SqlServerQueryPassword & ";Connection Timeout=5"
 
         End If
         Dim SQLConnection As SqlClient.SqlConnection

@@ -209,10 +209,10 @@ Partial Public Class Form1
         ' missing or unreadable.
         ComboBox3.Items.Add("vendor-cloud.example")
 
+        Dim myXmlTextReader As XmlTextReader = Nothing
         Try
 
             Dim Obj(), Found() As String, i As Integer
-            Dim myXmlTextReader As XmlTextReader = Nothing
             Dim Objdoc As New XmlDocument
             ' With no resolver, external DTDs and entities in the file are not fetched.
             Objdoc.XmlResolver = Nothing
@@ -255,6 +255,7 @@ Partial Public Class Form1
             myXmlTextReader.Close()
             myXmlTextReader = Nothing
         Catch ex As Exception
+            If myXmlTextReader IsNot Nothing Then myXmlTextReader.Close()
         End Try
     End Sub
 
@@ -551,13 +552,12 @@ Partial Public Class Form1
                 intSize = objFolder.size
                 strSize = intSize
                 ' Thresholds are 1024^3 and 1024^2 bytes. For example, 1610612736 bytes shows
-                ' "Size: 1.50 GB". A size of exactly 1048576 bytes matches no branch and keeps the
-                ' previous text.
+                ' "Size: 1.50 GB", and exactly 1048576 bytes "Size: 1.00 MB".
                 If intSize >= 1073741824 Then
                     strSize = (((intSize / 1024) / 1024) / 1024)
                     extractsfolder.Text = "Size: " & FormatNumber(strSize, 2) & " GB"
                 End If
-                If intSize < 1073741824 AndAlso intSize > 1048576 Then
+                If intSize < 1073741824 AndAlso intSize >= 1048576 Then
                     strSize = ((intSize / 1024) / 1024)
                     extractsfolder.Text = "Size: " & FormatNumber(strSize, 2) & " MB"
                 End If

@@ -217,6 +217,7 @@ Partial Public Class Form1
                 ServiceController2.Start()
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -248,6 +249,7 @@ Partial Public Class Form1
                 ServiceController2.Start()
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -286,9 +288,9 @@ Partial Public Class Form1
 
     Private Sub tasksrunning_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles tasksrunning.MouseDoubleClick
         ' Timer1 is paused while the prompt is open and restarted at the end, even when the user
-        ' answers No or the kill fails.
+        ' answers No, the kill fails or no process is selected.
         Timer1.Stop()
-        If MsgBox("Do you wish to stop the process " & tasksrunning.SelectedItem.ToString & "?", MsgBoxStyle.YesNo) = vbYes Then
+        If tasksrunning.SelectedItem IsNot Nothing AndAlso MsgBox("Do you wish to stop the process " & tasksrunning.SelectedItem.ToString & "?", MsgBoxStyle.YesNo) = vbYes Then
             Try
                 Dim p() As Process
                 p = Process.GetProcesses()
@@ -451,19 +453,24 @@ Partial Public Class Form1
                     a3inifile = a3inifile & line & vbNewLine
                 Next
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
             Try
-                Dim writefile As New StreamWriter(progfilepath.Text & "Apollosoft\A3\Practice1\A3DataClient.INI")
-                writefile.Write(a3inifile)
-                writefile.Close()
+                ' An ini that could not be read is not written over.
+                If a3inifile <> "" Then
+                    Dim writefile As New StreamWriter(progfilepath.Text & "Apollosoft\A3\Practice1\A3DataClient.INI")
+                    writefile.Write(a3inifile)
+                    writefile.Close()
+                End If
             Catch ex As Exception
-
+                MsgBox(ex.Message)
+                a3inifile = ""
             End Try
             Threading.Thread.Sleep(2000)
-            ' A3 is started again whether or not the rewrite succeeded.
+            ' A3 is started again whether or not the rewrite succeeded; success is reported only
+            ' when it did.
             Shell("sc start a3client", AppWinStyle.Hide, False)
-            MsgBox("Next Connection for A3 set for 5 Mins from now", MsgBoxStyle.Information)
+            If a3inifile <> "" Then MsgBox("Next Connection for A3 set for 5 Mins from now", MsgBoxStyle.Information)
         End If
 
 

@@ -92,8 +92,8 @@ Partial Public Class Form1
 
         Try
 
-            Directory.Delete("C:\Program Files\PostgreSQL\9.4\")
-            Directory.Delete("C:\Program Files (x86)\PostgreSQL\9.4\")
+            If Directory.Exists("C:\Program Files\PostgreSQL\9.4\") Then Directory.Delete("C:\Program Files\PostgreSQL\9.4\", True)
+            If Directory.Exists("C:\Program Files (x86)\PostgreSQL\9.4\") Then Directory.Delete("C:\Program Files (x86)\PostgreSQL\9.4\", True)
 
         Catch ex As Exception
 

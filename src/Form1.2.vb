@@ -54,7 +54,7 @@ Partial Public Class Form1
     Dim preventproblem As Object = False
     Dim exportpath As Object = ""
     Dim postdatabasefound As Object = ""
-    Dim postgrespassword As Object = "<postgres-password>"
+    Dim postgrespassword As Object = My.Settings.PostgresPassword
     Dim postgresconnectinstring As Object = ""
 
     Dim sqloutputspath As Object = "C:\EvmeriaShared\EvmeriaSoft\999TPPSYSTMONE\SQLOutputs\"
@@ -146,7 +146,7 @@ Partial Public Class Form1
         Button9.Enabled = True
         Button9.Text = "SQL SERVER"
         If IO.File.Exists("C:\Program Files (x86)\Apollosoft\EDT\Evmeria.Orpheus.Service.Regulator.Lte.exe") = True Then
-            postgrespassword = "<postgres-lte-password>"
+            postgrespassword = My.Settings.PostgresLtePassword
             LTEENABLED = True
             Button9.Enabled = False
             Button9.Text = "LTE ENABLED"
@@ -162,7 +162,7 @@ Partial Public Class Form1
             Label10.Visible = False
             PictureBox19.Visible = False
         Else
-            postgrespassword = "<postgres-password>"
+            postgrespassword = My.Settings.PostgresPassword
 
         End If
     End Sub
@@ -477,7 +477,7 @@ Partial Public Class Form1
                 ' otherwise sqlserverstringpassword keeps its previous text.
                 If services(i).ServiceName.ToString.Contains("MSSQL$APOLLOMED") Then
                     sqlinstancefound = services(i).ServiceName
-                    sqlserverstringpassword.Text = "Data Source=.\" & services(i).ServiceName.ToString & ";Initial Catalog=EDTV2;user id=sa;password=<sa-password>"
+                    sqlserverstringpassword.Text = "Data Source=.\" & services(i).ServiceName.ToString & ";Initial Catalog=EDTV2;user id=sa;password=" & My.Settings.SqlServerPassword
                 End If
             Next
         Catch ex As Exception

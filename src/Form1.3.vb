@@ -44,7 +44,7 @@ Partial Public Class Form1
                     ' "1.5 MB".
                     Dim divider As Integer = 1024
 
-                    If FileObject.Length < 1024 Then
+                    If FileObject.Length > 0 AndAlso FileObject.Length < 1024 Then
                         divider = FileObject.Length
                     End If
                     If FileObject.Length > 1024 Then
@@ -54,7 +54,7 @@ Partial Public Class Form1
                         divider = 1048576
                     End If
 
-                    Dim fdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss")
+                    Dim fdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
                     Dim lyear As String = fdate.Substring(6, 4)
                     Dim lmonth As String = fdate.Substring(3, 2)
                     Dim lday As String = fdate.Substring(0, 2)
@@ -131,7 +131,7 @@ Partial Public Class Form1
                             divider = 1048576
                         End If
 
-                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss")
+                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
                         Dim rdateyear As String = rdate.Substring(6, 4)
                         Dim rdatemonth As String = rdate.Substring(3, 2)
                         Dim rdateday As String = rdate.Substring(0, 2)
@@ -189,7 +189,7 @@ Partial Public Class Form1
                             divider = 1048576
                         End If
 
-                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss")
+                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
                         Dim rdateyear As String = rdate.Substring(6, 4)
                         Dim rdatemonth As String = rdate.Substring(3, 2)
                         Dim rdateday As String = rdate.Substring(0, 2)
@@ -243,7 +243,7 @@ Partial Public Class Form1
                             divider = 1048576
                         End If
 
-                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss")
+                        Dim rdate As String = FileObject.LastWriteTime.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
                         Dim rdateyear As String = rdate.Substring(6, 4)
                         Dim rdatemonth As String = rdate.Substring(3, 2)
                         Dim rdateday As String = rdate.Substring(0, 2)
@@ -300,7 +300,7 @@ Partial Public Class Form1
                 notesgrid.Visible = False
 
                 ' This local connection is separate from the form-level oCon, which the close
-                ' below works on.
+                ' below works on, so it is closed here once the table list is read.
                 Dim oCon As SqlConnection
                 Try
                     oCon = New SqlConnection(sqlserverstringpassword.Text)
@@ -329,6 +329,8 @@ Partial Public Class Form1
 
                     notesgrid.Visible = True
                 Catch ex As Exception
+                Finally
+                    If oCon IsNot Nothing Then oCon.Close()
                 End Try
 
                 Try
@@ -489,14 +491,13 @@ Partial Public Class Form1
 
                 Else
 
-                    ' Start is not awaited. A failure here is swallowed by the outer catch without
-                    ' any message.
+                    ' Start is not awaited. A failure here reaches the outer catch, which shows it.
                     ServiceController2.Start()
 
                 End If
 
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
 
         Else

@@ -117,8 +117,8 @@ Partial Public Class Form1
             ServiceController2.ServiceName = sqlinstancefound
             ServiceController2.Refresh()
             ' This toggles the service: anything not Stopped is stopped, and Stopped is started.
-            ' Confirmation is only asked when the label says running. Errors from setting the name
-            ' or reading the status are swallowed with no message.
+            ' Confirmation is only asked when the label says running. Errors from setting the name,
+            ' reading the status or starting are shown in a message.
             If ServiceController2.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then
                 Try
                     ServiceController2.Stop()
@@ -130,7 +130,7 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub tasksrunning_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tasksrunning.MouseUp
@@ -434,6 +434,7 @@ Partial Public Class Form1
                 Shell(progfilepath.Text & "Selvoto\SQLSuite\appremsqlsuite.exe " & forceremasfile, 2)
                 Exit Sub
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
         Else
             Try

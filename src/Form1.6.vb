@@ -25,9 +25,9 @@ Partial Public Class Form1
                     ' Contains compares in lower case, but Replace is case-sensitive. A key
                     ' written in other casing keeps the whole line as the code and fails the
                     ' length check.
-                    natcode.Text = line.Replace("Practice Code=", "")
-                    ' The length is checked before the text is trimmed, so a trailing space
-                    ' counts. "Practice Code=A12345 " gives 7 characters and logs the error.
+                    natcode.Text = line.Replace("Practice Code=", "").Trim
+                    ' The length is checked after the text is trimmed, so "Practice Code=A12345 "
+                    ' gives the 6 characters of A12345.
                     If natcode.Text.Length <> 6 Then
                         errorslogged = errorslogged & " - Nat Code not 6 characters - please edit C:\EvmeriaShared\EvmeriaSoft\Evmeria.ini" & vbNewLine
 
@@ -90,8 +90,8 @@ Partial Public Class Form1
             ' write access or a missing sShortDate value (GetValue returns Nothing, so ToString
             ' throws), leaves it unset, and the check runs again on the next call.
             If checkdatetime = False Then
+                Dim regKey As Microsoft.Win32.RegistryKey = Nothing
                 Try
-                    Dim regKey As Microsoft.Win32.RegistryKey
                     Dim regKeyshort As String
                     ' S-1-5-18 is the LocalSystem account. Opening it writable needs rights to
                     ' that hive; without them, this throws and the exception is swallowed.
@@ -103,6 +103,7 @@ Partial Public Class Form1
                     regKey.Close()
                     checkdatetime = True
                 Catch ex As Exception
+                    If regKey IsNot Nothing Then regKey.Close()
 
                 End Try
             End If
@@ -308,10 +309,10 @@ Partial Public Class Form1
                             ' "Server=" is 7 characters. In "Server=srv01;Port=5432;", the name
                             ' runs from index 7 up to ";Port=", which gives "srv01". Any port in
                             ' the file is ignored, and 5432 is always used. Without ";Port=", the
-                            ' length is negative, the exception is swallowed, and the connection
-                            ' string keeps its earlier value.
+                            ' name runs to the end of the line.
                             Dim servernameloc = line.IndexOf("Server=") + 7
                             Dim portloc As Integer = line.IndexOf(";Port=")
+                            If portloc < 0 Then portloc = line.Length
                             Dim servername As String = line.Substring(servernameloc, portloc - servernameloc)
 
                             postgresconnectinstring = "Server=" & servername & ";Port=5432;Database=" & postdatabasefound & ";User Id=postgres;Password=" & postgrespassword & ";Pooling=true;MinPoolSize=1;MaxPoolSize=20;Timeout=5;SslMode=Disable"
@@ -568,13 +569,13 @@ Partial Public Class Form1
                         ' Lines with "%" carry an IPv6 zone index and are skipped.
                         If line.Contains("%") Then
                         Else
-                            If line.Contains("192.") Then
+                            If line.Contains(": 192.") Then
                                 ipfound.Text = line.Replace("IP Address : ", "".Trim)
                             End If
-                            If line.Contains("172.") Then
+                            If line.Contains(": 172.") Then
                                 ipfound.Text = line.Replace("IP Address : ", "".Trim)
                             End If
-                            If line.Contains("10.") Then
+                            If line.Contains(": 10.") Then
                                 ipfound.Text = line.Replace("IP Address : ", "".Trim)
                             End If
                         End If

@@ -180,6 +180,7 @@ Partial Public Class Form1
                 tblSourceConfigtable = dsSupplies.Tables("sqlselected")
                 notesgrid.DataSource = tblSourceConfigtable
             Catch ex As System.Exception
+                MsgBox(ex.Message)
             End Try
 
 
@@ -316,7 +317,7 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -340,7 +341,7 @@ Partial Public Class Form1
                 ' FileShare.ReadWrite lets the log be read while another process still has it open
                 ' for writing.
                 Dim letologstream As New FileStream(progfilepath.Text & "evmeria medical systems ltd\apolloleto\logs\" & Now.ToString("yyyyMMdd") & "_LETO_LOG_File.txt", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-                Dim letologreader As New StreamReader(letologstream)
+                Using letologreader As New StreamReader(letologstream)
                 Dim leotologstring As String = ""
                 Dim cyclecount As Integer = 0
                 Dim cyclespeed As String = ""
@@ -359,7 +360,8 @@ Partial Public Class Form1
 
                         ' cyclespeed is converted to Integer implicitly. Any text that is not a
                         ' whole number throws, the catch skips the rest of the file and the
-                        ' totals, and the labels keep their previous values.
+                        ' totals, and the labels keep their previous values; the Using block
+                        ' still closes the reader and its stream.
                         totalspeed += cyclespeed
                     End If
                     If leotologstring.ToLower.Contains("error") Then
@@ -380,6 +382,7 @@ Partial Public Class Form1
                 Dim speedcalc As Double = (((totalspeed / cyclecount) / 1000))
                 patientstoday.Text = "Loaded Today: " & cyclecount
                 speedtoday.Text = "Speed: " & FormatNumber(CDbl(speedcalc), 2) & " secs"
+                End Using
 
             End If
         Catch ex As Exception

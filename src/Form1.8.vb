@@ -35,7 +35,7 @@ Partial Public Class Form1
             Dim account As String = "Everyone"
             Dim dInfo As New DirectoryInfo(dirfilepathtoedit)
             Dim dSecurity As DirectorySecurity = New DirectorySecurity()
-            dSecurity.AddAccessRule(New FileSystemAccessRule(account, FileSystemRights.Modify, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            dSecurity.AddAccessRule(New FileSystemAccessRule(account, FileSystemRights.ReadAndExecute, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dInfo.SetAccessControl(dSecurity)
         Catch ex As Exception
 
@@ -45,7 +45,7 @@ Partial Public Class Form1
             Dim account As String = "Everyone"
             Dim dInfo As New DirectoryInfo(dirfilepathtoedit)
             Dim dSecurity As DirectorySecurity = New DirectorySecurity()
-            dSecurity.AddAccessRule(New FileSystemAccessRule(account, FileSystemRights.Modify, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
+            dSecurity.AddAccessRule(New FileSystemAccessRule(account, FileSystemRights.ReadAndExecute, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dInfo.SetAccessControl(dSecurity)
         Catch ex As Exception
 
@@ -109,7 +109,7 @@ Partial Public Class Form1
             startInfo.Verb = "runas"
             Process.Start(startInfo)
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         Try
             Shell("sc stop a3client", AppWinStyle.MinimizedFocus)
@@ -167,8 +167,8 @@ trymakingchanges:
                 Dim contents As String = reader.ReadToEnd
                 reader.Close()
                 If contents.Contains("#temp_file_limit = -1") Then
-                    Dim writer As New StreamWriter(postinstallpath.Text & "\data\postgresql.conf")
-                    If natcode.Text.ToLower.Substring(0, 1) = "z" Then
+                    Using writer As New StreamWriter(postinstallpath.Text & "\data\postgresql.conf")
+                    If natcode.Text.ToLower.StartsWith("z") Then
                         writer.Write(contents.Replace("max_connections = 100",
                                                       "max_connections = 600").Replace("#track_counts = on",
                                                                                        "track_counts = on").Replace("#autovacuum = on", "autovacuum = on").Replace("#temp_buffers = 8MB",
@@ -190,6 +190,7 @@ trymakingchanges:
                     End If
 
                     writer.Close()
+                    End Using
                     MsgBox("Postgresql.Conf Updated", MsgBoxStyle.Information)
                 Else
                     MsgBox("Postgresql.conf is already configured", MsgBoxStyle.Information)
@@ -200,7 +201,7 @@ trymakingchanges:
                 postinstallpath.Text = answer.ToString
                 trycounter = trycounter - 1
                 If trycounter = 0 Then
-                    Exit Sub
+                    GoTo restartpostgres
                 End If
                 GoTo trymakingchanges
             End If
@@ -238,13 +239,14 @@ trymakingchanges:
             Dim dSecurity As DirectorySecurity = New DirectorySecurity()
             dSecurity.AddAccessRule(New FileSystemAccessRule(account, FileSystemRights.Modify, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow))
             dInfo.SetAccessControl(dSecurity)
-            If natcode.Text.Substring(0, 1) = "Z" Then
+            If natcode.Text.ToLower.StartsWith("z") Then
                 MsgBox("Apolloshared Folder now has Permission for Everyone incase of future client installs to connect over", MsgBoxStyle.Information)
             End If
         Catch ex As Exception
             MsgBox("Cannot grant permissions because " & ex.Message)
         End Try
 
+restartpostgres:
         Try
             Threading.Thread.Sleep(3000)
             Shell("sc start " & postgresservicenamefound, AppWinStyle.MinimizedFocus)
@@ -267,6 +269,7 @@ trymakingchanges:
                 If clinsys.Text.ToLower.Contains("leto") = True Then
                     Dim reader As New StreamReader("C:\windows\sqshosts.ini")
                     Dim contents As String = reader.ReadToEnd
+                    reader.Close()
                     If contents.ToLower.Contains("letopostgresql") = False Then
                         errorslogged = errorslogged & " - please make sure Alias=LetoPostGreSQL in sqshosts.ini" & vbCrLf
                     End If

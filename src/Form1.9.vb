@@ -9,6 +9,7 @@ Partial Public Class Form1
     Private Sub Label12_Click_1(sender As Object, e As EventArgs) Handles Label12.Click
         Dim pass As String
         pass = InputBox("What Password do you want to use for SQLSuite?", "PASSWORD", "ChangeMe")
+        If pass = "" Then Exit Sub
         Dim dbcon As New Npgsql.NpgsqlConnection
 
         Dim dbcmd As New NpgsqlCommand
@@ -36,7 +37,8 @@ Partial Public Class Form1
             dbcon.Open()
             dbcmd.Connection = dbcon
             dbcmd.CommandType = CommandType.Text
-            dbcmd.CommandText = letoupgrade.Text.Replace("m3dical", pass)
+            dbcmd.CommandText = letoupgrade.Text.Replace("'m3dical'", "@pass")
+            dbcmd.Parameters.AddWithValue("pass", pass)
             Dim da As NpgsqlDataAdapter
             da = New NpgsqlDataAdapter(dbcmd)
             da.Fill(ds)
@@ -107,7 +109,7 @@ Partial Public Class Form1
         SQLserverpass = InputBox("Whats the SQLServer new password?", "Password", "Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=")
         sqlserverstringpassword.Text = SQLserverpass + ";Connection Timeout=5"
         MsgBox(sqlserverstringpassword.Text)
-        passwordfoundsqlserver = sqlserverstringpassword.Text.Substring(sqlserverstringpassword.Text.LastIndexOf("password=") + 9)
+        If SQLserverpass.Contains("password=") Then passwordfoundsqlserver = SQLserverpass.Substring(SQLserverpass.LastIndexOf("password=") + 9)
     End Sub
 
     Private Sub Button29_Click(sender As Object, e As EventArgs) Handles Button29.Click
@@ -176,7 +178,7 @@ Partial Public Class Form1
                 ServiceController2.Start()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -469,7 +471,7 @@ Partial Public Class Form1
                     Shell("C:\tempclean.bat", AppWinStyle.MinimizedNoFocus, False)
 
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
                 End Try
             End If
         End If

@@ -37,6 +37,42 @@ Namespace My
                 Return CType(Me("TelroNo_supportconrefN3_IMKeyDeliveryService"),String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<postgres-password>")>  _
+        Public ReadOnly Property PostgresPassword() As String
+            Get
+                Return CType(Me("PostgresPassword"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<postgres-lte-password>")>  _
+        Public ReadOnly Property PostgresLtePassword() As String
+            Get
+                Return CType(Me("PostgresLtePassword"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("<sa-password>")>  _
+        Public ReadOnly Property SqlServerPassword() As String
+            Get
+                Return CType(Me("SqlServerPassword"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("SA_PASSWORD_PLACEHOLDER")>  _
+        Public ReadOnly Property SqlServerQueryPassword() As String
+            Get
+                Return CType(Me("SqlServerQueryPassword"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

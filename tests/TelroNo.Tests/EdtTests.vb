@@ -47,11 +47,23 @@ Public Class EdtTests
              End Sub)
     End Sub
 
+    ''' <summary>Open TCP connections to the SQL Server stand-in's port 1433.</summary>
+    Private Shared Function SqlConnections() As Integer
+        Return File.ReadAllLines("/proc/net/tcp").Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).Count(Function(f) f(2).EndsWith(":0599") AndAlso f(3) = "01")
+    End Function
+
     <Fact>
     Public Sub SqlServerPageListsTablesAndSavesAnEditedValue()
         Reset("CREATE TABLE SchemaVersion (Version INT)", "INSERT INTO SourceConfiguration VALUES (1, 'RUNINHOUR', '15'), (1, 'CANDATALOAD', 'True')")
         Dim console = StartTpp()
         OnUi(Sub() console.Button9.PerformClick())
+        ' Opening the page again reuses the pooled connection: the table list's own is closed.
+        Dim open = SqlConnections()
+        For i = 1 To 3
+            OnUi(Sub() console.Button4.PerformClick())
+            OnUi(Sub() console.Button9.PerformClick())
+        Next
+        Assert.Equal(open, SqlConnections())
         OnUi(Sub()
                  Assert.Same(console.sourceconfig, console.TabControl2.SelectedTab)
                  Assert.Equal({"ControlSource", "Loader", "RegulatorLog", "SourceConfiguration", ".NET Job Runs Only"}, console.sqlservercombo.Items.Cast(Of String).ToArray())
@@ -63,6 +75,15 @@ Public Class EdtTests
         Answering(Sub() console.updatesql.PerformClick(), "Yes")
         Assert.Equal("30", Edt("SELECT Value FROM SourceConfiguration WHERE Name = 'RUNINHOUR'").Rows(0)(0))
         Assert.Equal({"Do you wish to update values in the table: SourceConfiguration"}, Messages)
+    End Sub
+
+    <Fact>
+    Public Sub SqlServerTickDoubleClickTakesTheTypedConnectionAndItsPassword()
+        Dim console = StartConsole(Practice("A12345", "Test Surgery"))
+        AnswerInput("Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=typed1")
+        Raise(console.sqlservertick, "OnDoubleClick", EventArgs.Empty)
+        Assert.Contains("Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=typed1;Connection Timeout=5", Messages)
+        Assert.Equal("typed1", OnUi(Function() Field(console, "passwordfoundsqlserver")))
     End Sub
 
     <Fact>

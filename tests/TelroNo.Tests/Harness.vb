@@ -254,7 +254,8 @@ End Class
 
 ''' <summary>
 ''' A throwaway service for a test: an init script in /etc/init.d whose state is a file, so the
-''' services stand-in finds it, reads its status and starts and stops it. Dispose removes it.
+''' services stand-in finds it, reads its status and starts and stops it; each start and stop is
+''' logged. Dispose removes it.
 ''' </summary>
 Public Class FakeService
     Implements IDisposable
@@ -263,7 +264,9 @@ Public Class FakeService
     Public Sub New(name As String, Optional running As Boolean = False)
         script = "/etc/init.d/" & name
         state = Path.Combine(Path.GetTempPath(), "telrono-service-" & name.Replace(" ", "_").Replace("$", "_"))
-        File.WriteAllText(script, "#!/bin/sh" & vbLf & "case ""$1"" in start) touch '" & state & "' ;; stop) rm -f '" & state & "' ;; status) test -e '" & state & "' ;; esac" & vbLf)
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "case ""$1"" in start|stop) echo $1 >> '" & state & ".log' ;; esac" & vbLf &
+                                  "case ""$1"" in start) touch '" & state & "' ;; stop) rm -f '" & state & "' ;; status) test -e '" & state & "' ;; esac" & vbLf)
+        File.Delete(state & ".log")
         Process.Start("chmod", "+x """ & script & """").WaitForExit()
         If running Then File.WriteAllText(state, "") Else File.Delete(state)
     End Sub
@@ -274,8 +277,16 @@ Public Class FakeService
         End Get
     End Property
 
+    ''' <summary>The starts and stops so far, in order.</summary>
+    Public ReadOnly Property Verbs As String()
+        Get
+            Return If(File.Exists(state & ".log"), File.ReadAllLines(state & ".log"), {})
+        End Get
+    End Property
+
     Public Sub Dispose() Implements IDisposable.Dispose
         File.Delete(script)
         File.Delete(state)
+        File.Delete(state & ".log")
     End Sub
 End Class

@@ -164,6 +164,13 @@ Public Class JobTests
         Assert.Equal({"A=1", "B=2"}, {lines(0), lines(2)})
         Assert.InRange(Date.Parse(lines(1).Replace("NextConnection=", "")), Now.AddMinutes(4), Now.AddMinutes(5))
         Assert.Contains("Next Connection for A3 set for 5 Mins from now", Messages)
+
+        ' An ini that cannot be read is not written over, and no success is claimed.
+        console = StartConsole(Files())
+        Answer("Yes")
+        Raise(console.A3details, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        Assert.False(File.Exists(ini))
+        Assert.DoesNotContain("Next Connection for A3 set for 5 Mins from now", Messages)
     End Sub
 
     <Fact>
@@ -226,6 +233,12 @@ Public Class JobTests
                              console.fivea3configuration, console.postconftick, console.sqlsuiteopened, console.sqlupgradedtick},
                             Sub(tick) Assert.Equal(Png(TelroNo.My.Resources._20070211135919_Green_tick), Png(tick.Image)))
              End Sub)
+        ' LTE's step 1 clears a leftover PostgreSQL 9.4 folder, files and all.
+        Const Leftover = "C:\Program Files (x86)\PostgreSQL\9.4\"
+        Directory.CreateDirectory(Leftover)
+        File.WriteAllText(Leftover & "/postgres.exe", "")
+        Click(console.Label39)
+        Assert.False(Directory.Exists(Leftover))
         Click(console.createapolloini)
         WaitFor(Function() File.Exists("creator-ran"), 5)
         Directory.Delete("/Leto Install", True)

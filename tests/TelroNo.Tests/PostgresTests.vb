@@ -14,16 +14,22 @@ Public Class PostgresTests
     ' Waits for PostgreSQL (a test may have stopped it) and starts it if it stays down.
     Private Shared Sub PostgresUp()
         For i = 1 To 60
-            Try
-                NpgsqlConnection.ClearAllPools()
-                Pg("postgres", "SELECT 1")
-                Return
-            Catch ex As Exception
-                If i = 20 Then Process.Start("/usr/sbin/service", "postgresql start").WaitForExit()
-                Threading.Thread.Sleep(500)
-            End Try
+            If Up() Then Return
+            If i = 20 Then Process.Start("/usr/sbin/service", "postgresql start").WaitForExit()
+            Threading.Thread.Sleep(500)
         Next
     End Sub
+
+    ' Whether PostgreSQL answers now.
+    Private Shared Function Up() As Boolean
+        Try
+            NpgsqlConnection.ClearAllPools()
+            Pg("postgres", "SELECT 1")
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
     Private Shared Sub Recreate(database As String)
         Pg("postgres", "DROP DATABASE IF EXISTS " & database & " WITH (FORCE)")
@@ -115,7 +121,10 @@ Public Class PostgresTests
 
     <Fact>
     Public Sub ComboBox2BuildsIm1tppAndRewritesTheHostOrganisation()
-        Dim console = StartConsole(Tpp(""))
+        Const PsqlExe = "C:\Program Files\PostgreSQL\10\bin\psql.exe"
+        Dim files = Tpp("")
+        files.Add(PsqlExe, "")
+        Dim console = StartConsole(files)
         Recreate("im1tpp")
         Dim config = Path.Combine(Environment.CurrentDirectory, "config")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
@@ -128,30 +137,38 @@ Public Class PostgresTests
                          f.Close()
                      End Sub)
             OnUi(Sub() console.ComboBox2.SelectedItem = "Create TPP PostGres DB")
+            Assert.Equal({"localhost:5432:*:postgres:<postgres-password>"}, File.ReadAllLines(config & "\postgresql\pgpass.conf"))
+            Assert.False(File.Exists("C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql"))
+            Assert.Equal({"A12345"}, Column("im1tpp", "SELECT organisation_code FROM apollosystems.hostorganisation"))
+
+            Pg("im1tpp", "INSERT INTO apollosystems.hostorganisation VALUES (2, 'Other', 'B99999');")
+            OnUi(Sub() console.ComboBox2.SelectedItem = "Check HostOrganisation Table")
+            Assert.Equal({"1 Test Surgery A12345"}, Column("im1tpp", "SELECT concat_ws(' ', organisationid, organisation_name, organisation_code) FROM apollosystems.hostorganisation"))
+
+            OnUi(Sub() console.ComboBox2.SelectedItem = "Vacuum EMIS Leto Tables")
+            Assert.Contains("No Leto Clinical System Found", Messages)
+
+            ' Without psql.exe in a folder that the console knows, it says so.
+            File.Delete(PsqlExe)
+            Answer("Yes")
+            OnUi(Sub() console.ComboBox2.SelectedItem = "Create TPP PostGres DB")
+            Assert.Contains("psql.exe not found under C:\Program Files\PostgreSQL", Messages)
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
         End Try
-        Assert.Equal({"localhost:5432:*:postgres:<postgres-password>"}, File.ReadAllLines(config & "\postgresql\pgpass.conf"))
-        Assert.False(File.Exists("C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql"))
-        Assert.Equal({"A12345"}, Column("im1tpp", "SELECT organisation_code FROM apollosystems.hostorganisation"))
-
-        Pg("im1tpp", "INSERT INTO apollosystems.hostorganisation VALUES (2, 'Other', 'B99999');")
-        OnUi(Sub() console.ComboBox2.SelectedItem = "Check HostOrganisation Table")
-        Assert.Equal({"1 Test Surgery A12345"}, Column("im1tpp", "SELECT concat_ws(' ', organisationid, organisation_name, organisation_code) FROM apollosystems.hostorganisation"))
-
-        OnUi(Sub() console.ComboBox2.SelectedItem = "Vacuum EMIS Leto Tables")
-        Assert.Contains("No Leto Clinical System Found", Messages)
     End Sub
 
     <Fact>
-    Public Sub VacuumEmisLetoTablesStopsLetoAndRewritesTheTables()
+    Public Sub VacuumEmisLetoTablesStopsLetoRewritesTheTablesAndStartsLetoAgain()
         Dim console = StartConsole(Leto("A12345", ""))
         Const Files = "SELECT relfilenode FROM pg_class WHERE relname IN ('ADDRESS', 'STAFF') ORDER BY relname"
         Dim before = Column("acrweb", Files)
         Using leto As New FakeService("Evmeria Leto", True)
             Answer("Yes")
             OnUi(Sub() console.ComboBox2.SelectedItem = "Vacuum EMIS Leto Tables")
-            Assert.False(leto.Running)
+            WaitFor(Function() leto.Verbs.Length = 2, 5)
+            Assert.Equal({"stop", "start"}, leto.Verbs)
+            Assert.True(leto.Running)
         End Using
         ' VACUUM FULL rewrites each table into a new file: the first and the last of the list.
         Assert.Empty(Column("acrweb", Files).Intersect(before))
@@ -174,6 +191,11 @@ Public Class PostgresTests
         AssertEvmeriaPassword("ChangeMe1")
 
         AnswerInput("Chosen2")
+        Raise(console.Label12, "OnClick", EventArgs.Empty)
+        AssertEvmeriaPassword("Chosen2")
+
+        ' An empty answer (or Cancel) changes nothing.
+        AnswerInput("")
         Raise(console.Label12, "OnClick", EventArgs.Empty)
         AssertEvmeriaPassword("Chosen2")
 
@@ -206,6 +228,30 @@ Public Class PostgresTests
         Assert.Contains("Postgresql.conf is already configured", Messages)
         Assert.Contains("pg_hba.conf Already Updated", Messages)
         Assert.Equal({"100"}, Column("acrweb", "SELECT character_maximum_length FROM information_schema.columns WHERE column_name = 'ENCRYPTSTR'"))
+    End Sub
+
+    <Fact>
+    Public Sub Label54WithoutAPracticeCodeWritesTheConfAndAfterTwoWrongPathsStartsPostgresAgain()
+        Const Data = "C:\Program Files\PostgreSQL\10\data\"
+        Dim files = Practice("", "Test Surgery")
+        files.Add(Data & "postgresql.conf", "#temp_file_limit = -1" & vbLf)
+        Dim console = StartConsole(files)
+        Try
+            AnswerInput("C:\Program Files\PostgreSQL\10")
+            Raise(console.Label54, "OnClick", EventArgs.Empty)
+            Assert.Equal("temp_file_limit = " & OnUi(Function() CStr(Field(console, "spacehalf"))) & vbLf, File.ReadAllText(Data & "postgresql.conf"))
+            PostgresUp()
+
+            ' No postgresql.conf at the path nor at the two answers: the console gives up and starts PostgreSQL itself.
+            OnUi(Sub() console.postinstallpath.Text = "C:\nowhere")
+            AnswerInput("C:\nowhere")
+            AnswerInput("C:\nowhere")
+            Raise(console.Label54, "OnClick", EventArgs.Empty)
+            WaitFor(AddressOf Up, 15)
+            Assert.True(Up())
+        Finally
+            PostgresUp()
+        End Try
     End Sub
 
     <Fact>

@@ -130,6 +130,9 @@ Public Class ServicesTests
             Try
                 Dim console = StartConsole(Practice("A12345", "Test Surgery"))
                 Tick(console)
+                ' A double-click with nothing selected asks nothing and keeps the timer running.
+                Raise(console.tasksrunning, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+                OnUi(Sub() Assert.True(console.Timer1.Enabled))
                 OnUi(Sub()
                          Dim listed = console.tasksrunning.Items.Cast(Of String)
                          Assert.Contains("a3dataservices", listed)
