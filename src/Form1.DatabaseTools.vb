@@ -444,7 +444,7 @@ GoNext:
     End Function
 
 
-    Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dotnettimer.Tick
+    Private Sub dotnettimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dotnettimer.Tick
         dotnettimer.Stop()
         Dim mydotnet As Boolean = False
         If startdotnetcheck = True Then

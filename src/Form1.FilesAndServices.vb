@@ -71,7 +71,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub PictureBox10_Click(sender As Object, e As EventArgs) Handles PictureBox11.Click
+    Private Sub PictureBox11_Click(sender As Object, e As EventArgs) Handles PictureBox11.Click
         Try
             Clipboard.Clear()
             Clipboard.SetText("PLACEHOLDER_CODE")
@@ -493,7 +493,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Label62_Click_1(sender As Object, e As EventArgs) Handles Label74.Click
+    Private Sub Label74_Click(sender As Object, e As EventArgs) Handles Label74.Click
 
         Try
             Dim myProcessInfo As New ProcessStartInfo

@@ -400,11 +400,11 @@ restartpostgres:
     Private Sub Label34_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label34.MouseLeave
         Label34.ForeColor = Color.LightGray
     End Sub
-    Private Sub Label18_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label18.MouseEnter, Label54.MouseEnter, Label57.MouseEnter, Label58.MouseEnter, Label65.MouseEnter, Label69.MouseEnter, Label71.MouseEnter, Label72.MouseEnter, Label73.MouseEnter, Label74.MouseEnter, Label75.MouseEnter
+    Private Sub linklabel_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label18.MouseEnter, Label54.MouseEnter, Label57.MouseEnter, Label58.MouseEnter, Label65.MouseEnter, Label69.MouseEnter, Label71.MouseEnter, Label72.MouseEnter, Label73.MouseEnter, Label74.MouseEnter, Label75.MouseEnter
         sender.ForeColor = Color.FromArgb(91, 192, 222)
     End Sub
 
-    Private Sub Label18_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label18.MouseLeave, Label54.MouseLeave, Label57.MouseLeave, Label58.MouseLeave, Label65.MouseLeave, Label69.MouseLeave, Label71.MouseLeave, Label72.MouseLeave, Label73.MouseLeave, Label74.MouseLeave, Label75.MouseLeave
+    Private Sub linklabel_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label18.MouseLeave, Label54.MouseLeave, Label57.MouseLeave, Label58.MouseLeave, Label65.MouseLeave, Label69.MouseLeave, Label71.MouseLeave, Label72.MouseLeave, Label73.MouseLeave, Label74.MouseLeave, Label75.MouseLeave
         sender.ForeColor = Color.LightGray
     End Sub
 

@@ -172,7 +172,7 @@ Partial Public Class Form1
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub Button24_Click(sender As Object, e As EventArgs) Handles updatesql.Click
+    Private Sub updatesql_Click(sender As Object, e As EventArgs) Handles updatesql.Click
         If MsgBox("Do you wish to update values in the table: " & sqlservercombo.SelectedItem, vbYesNo) = vbYes Then
             updatesourceconfig()
         Else

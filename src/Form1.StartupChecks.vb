@@ -556,11 +556,11 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub RepositorysToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles Label69.Click
+    Private Sub Label69_Click(sender As Object, e As EventArgs) Handles Label69.Click
         Process.Start("http://www.support-host.example/reposinst/")
     End Sub
 
-    Private Sub ToolStripMenuItem6_Click(sender As Object, e As EventArgs) Handles Label71.Click
+    Private Sub Label71_Click(sender As Object, e As EventArgs) Handles Label71.Click
         Try
 
 
@@ -575,7 +575,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles Label72.Click
+    Private Sub Label72_Click(sender As Object, e As EventArgs) Handles Label72.Click
         Try
             Process.Start("C:\")
         Catch ex As Exception

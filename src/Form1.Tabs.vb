@@ -402,7 +402,7 @@ Partial Public Class Form1
     ''' This runs once per start. It stops itself, then moves the caret to the end so the latest
     ''' text is in view.
     ''' </summary>
-    Private Sub Timer5_Tick(sender As Object, e As EventArgs) Handles scrolltime.Tick
+    Private Sub scrolltime_Tick(sender As Object, e As EventArgs) Handles scrolltime.Tick
 
         scrolltime.Stop()
         TextBox2.Select(TextBox2.TextLength, 0)

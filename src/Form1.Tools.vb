@@ -122,7 +122,7 @@ Partial Public Class Form1
         postgresdetails(postgresconnectinstring, "INSERT INTO apollosystems.hostorganisation(organisationid, organisation_name, organisation_code) VALUES ('1', '" + practicename.Text.Replace("'", "''") + "', '" + natcode.Text.Replace("'", "''") + "');")
     End Sub
 
-    Private Sub Label46_Click_1(sender As Object, e As EventArgs) Handles Label73.Click
+    Private Sub Label73_Click(sender As Object, e As EventArgs) Handles Label73.Click
         Try
 
             remoteUri = "http://www.downloads.example/downloads/im1/SchemaReplacement-TPP.exe"
