@@ -32,8 +32,8 @@ Partial Public Class Form1
                 Dim sAnswer = MsgBox("Do you wish to create the IM1TPP database in Postgres? Please remember to run update patch afterwards for latest schema changes", vbYesNo)
                 If sAnswer = vbYes Then
                     Try
-                        Dim sstring As String = My.Resources.CREATE_AND_POPULATE_IM1TPP
-                        File.WriteAllText("C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql", sstring)
+                        Dim sqlscript As String = My.Resources.CREATE_AND_POPULATE_IM1TPP
+                        File.WriteAllText("C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql", sqlscript)
                     Catch ex As Exception
                         MsgBox(ex.Message)
                     End Try
@@ -44,10 +44,10 @@ Partial Public Class Form1
                         If Not Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\postgresql") Then
                             Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\postgresql")
                         End If
-                        Dim file2 As StreamWriter = New StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\postgresql\pgpass.conf")
-                        passfile2 = "localhost:5432:*:postgres:" & postgrespassword
-                        file2.WriteLine(passfile2)
-                        file2.Close()
+                        Dim pgpassfile As StreamWriter = New StreamWriter(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\postgresql\pgpass.conf")
+                        pgpassline = "localhost:5432:*:postgres:" & postgrespassword
+                        pgpassfile.WriteLine(pgpassline)
+                        pgpassfile.Close()
                         Threading.Thread.Sleep(3000)
                         Dim postgresexelocation As String = ""
                         If File.Exists("C:\Program Files\PostgreSQL\9.3\bin\psql.exe") Then : postgresexelocation = "C:\Program Files\PostgreSQL\9.3\bin\psql.exe" : End If
@@ -56,19 +56,19 @@ Partial Public Class Form1
                         If File.Exists("C:\Program Files\PostgreSQL\10\bin\psql.exe") Then : postgresexelocation = "C:\Program Files\PostgreSQL\10\bin\psql.exe" : End If
                         If postgresexelocation = "" Then Throw New FileNotFoundException("psql.exe not found under C:\Program Files\PostgreSQL")
 
-                        Dim su As New Process
-                        Dim suinfo As New ProcessStartInfo
+                        Dim psql As New Process
+                        Dim psqlinfo As New ProcessStartInfo
 
-                        Dim mysql As String = Convert.ToString("/C " & Chr(34) & postgresexelocation & Chr(34) & " -h localhost -U postgres -f C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql -o C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.log --no-password")
+                        Dim psqlarguments As String = Convert.ToString("/C " & Chr(34) & postgresexelocation & Chr(34) & " -h localhost -U postgres -f C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql -o C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.log --no-password")
 
                         'POSTGRES TOOLS PARSING
-                        suinfo.WindowStyle = ProcessWindowStyle.Normal
-                        suinfo.FileName = "cmd.exe"
-                        suinfo.Arguments = mysql
+                        psqlinfo.WindowStyle = ProcessWindowStyle.Normal
+                        psqlinfo.FileName = "cmd.exe"
+                        psqlinfo.Arguments = psqlarguments
 
-                        su.StartInfo = suinfo
-                        su.Start()
-                        su.WaitForExit()
+                        psql.StartInfo = psqlinfo
+                        psql.Start()
+                        psql.WaitForExit()
 
                     Catch ex As Exception
                         MsgBox(ex.Message)
@@ -147,11 +147,11 @@ Partial Public Class Form1
 
 
         Try
-            Dim hmment As Integer = 0
+            Dim queuefilecount As Integer = 0
             For Each pictureFile As String In Directory.GetFiles(progfilepath.Text & "apollosoft\a2\client\queue\", "*", SearchOption.TopDirectoryOnly)
-                hmment = hmment + 1
+                queuefilecount = queuefilecount + 1
             Next
-            If hmment > 1 Then
+            If queuefilecount > 1 Then
                 Process.Start(progfilepath.Text & "apollosoft\a2\client\queue\")
             End If
 
@@ -201,8 +201,8 @@ Partial Public Class Form1
                 Try
                     Dim PortNumber = CInt(TextBox19.Text)
                     Dim HostAddress = ComboBox3.Text
-                    Dim bTest = IsPortOpen(HostAddress, PortNumber)
-                    MessageBox.Show("URL: " & ComboBox3.Text & vbCrLf & "Port: " & TextBox19.Text & vbCrLf & vbCrLf & "Result Is " & bTest)
+                    Dim portopen = IsPortOpen(HostAddress, PortNumber)
+                    MessageBox.Show("URL: " & ComboBox3.Text & vbCrLf & "Port: " & TextBox19.Text & vbCrLf & vbCrLf & "Result Is " & portopen)
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
@@ -277,8 +277,8 @@ Partial Public Class Form1
                 System.Diagnostics.FileVersionInfo.GetVersionInfo(downloadpathstring & downloadfilenamestring)
                 Dim myversionDetails As FileVersionInfo
                 myversionDetails = System.Diagnostics.FileVersionInfo.GetVersionInfo(downloadpathstring & downloadfilenamestring)
-                Dim myver1FileVersion As String = myversionDetails.FileVersion
-                Dim nAnswer = MsgBox("Version " & myver1FileVersion & " of " & downloadpathstring & downloadfilenamestring & " already exists.  Do you wish to still download file again?", vbYesNo)
+                Dim fileversion As String = myversionDetails.FileVersion
+                Dim nAnswer = MsgBox("Version " & fileversion & " of " & downloadpathstring & downloadfilenamestring & " already exists.  Do you wish to still download file again?", vbYesNo)
                 If nAnswer = vbNo Then
                     'opens folder
                     Process.Start(downloadpathstring)
@@ -323,15 +323,15 @@ GoNext:
             sqlserverstringpassword.Text = "Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=" & My.Settings.SqlServerQueryPassword & ";Connection Timeout=5"
 
         End If
-        Dim SQLConnection As SqlClient.SqlConnection
-        SQLConnection = New SqlClient.SqlConnection(sqlserverstringpassword.Text)
+        Dim edtv2connection As SqlClient.SqlConnection
+        edtv2connection = New SqlClient.SqlConnection(sqlserverstringpassword.Text)
 
         Dim sql As String = ""
         Try
             sql = sqlneedsrunning
 
             'Sql Adapter
-            Dim adapter As New SqlDataAdapter(sql, SQLConnection)
+            Dim adapter As New SqlDataAdapter(sql, edtv2connection)
             Dim ds As DataSet = New DataSet
             adapter.Fill(ds, "dummyfill")
             Try
@@ -353,11 +353,11 @@ GoNext:
             ''REPORTS
             'populates installed reports in the listbox
             Try
-                For Each column As DataGridViewRow In sqlserverdatagrid.Rows
-                    If Not column.IsNewRow Then 'don't  show A new record empty row
-                        If Not column.Cells(0).Value.ToString.Contains("Orpheus") Then ' DONT SHOW ORPHEUS REPORTS
-                            If Not installedreportslistbox.Items.Contains(column.Cells(0).Value.ToString) Then
-                                installedreportslistbox.Items.Add(column.Cells(0).Value.ToString)
+                For Each row As DataGridViewRow In sqlserverdatagrid.Rows
+                    If Not row.IsNewRow Then 'don't  show A new record empty row
+                        If Not row.Cells(0).Value.ToString.Contains("Orpheus") Then ' DONT SHOW ORPHEUS REPORTS
+                            If Not installedreportslistbox.Items.Contains(row.Cells(0).Value.ToString) Then
+                                installedreportslistbox.Items.Add(row.Cells(0).Value.ToString)
 
                             End If
 
@@ -369,17 +369,17 @@ GoNext:
             End Try
 
             adapter.Dispose()
-            SQLConnection.Close()
+            edtv2connection.Close()
 
             Return "'" & sqlneedsrunning & "'" & vbCrLf & "Ran Successfully"
 
 
         Catch ex As Exception
 
-            SQLConnection.Close()
+            edtv2connection.Close()
             Return ex.Message
         Finally
-            SQLConnection.Close()
+            edtv2connection.Close()
 
         End Try
 
@@ -410,8 +410,8 @@ GoNext:
                 Try
 
                     myrows = 0
-                    For Each my2 As DataGridViewRow In postgresdatasizegrid.Rows
-                        If Not my2.IsNewRow Then
+                    For Each row As DataGridViewRow In postgresdatasizegrid.Rows
+                        If Not row.IsNewRow Then
                             myrows = myrows + 1
                         End If
                     Next
@@ -446,7 +446,7 @@ GoNext:
 
     Private Sub dotnettimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dotnettimer.Tick
         dotnettimer.Stop()
-        Dim mydotnet As Boolean = False
+        Dim dotnetjobfound As Boolean = False
         If startdotnetcheck = True Then
             Try
                 If regulatorservice.Text.ToLower.Contains("running") Then
@@ -454,7 +454,7 @@ GoNext:
                         If searchdirectory.ToString.Contains("shadowCachesFTPSource") Then
 
                             dotnetrunningjoblabel.ForeColor = Color.White
-                            mydotnet = True
+                            dotnetjobfound = True
                             dotnetrunningjoblabel.BackColor = Color.LightSeaGreen
                             dotnetrunningjoblabel.Text = ".NET IS DATALOADING"
                             Exit For
@@ -473,13 +473,13 @@ GoNext:
 
                             dotnetrunningjoblabel.BackColor = Color.LightSeaGreen
                             dotnetrunningjoblabel.ForeColor = Color.White
-                            mydotnet = True
+                            dotnetjobfound = True
 
                             Exit For
                         End If
 
                     Next
-                    If mydotnet = False Then
+                    If dotnetjobfound = False Then
 
                         dotnetrunningjoblabel.BackColor = Color.Transparent
                         dotnetrunningjoblabel.ForeColor = Color.PaleVioletRed

@@ -104,8 +104,8 @@ Partial Public Class Form1
         WebBrowser1.Navigate("https://www.support-portal.example/reports/a3status/GetINIFile.aspx")
 
     End Sub
-    Public Sub filterrrlog()
-        Dim cleararedown As Boolean = False
+    Public Sub filterregulatorlog()
+        Dim cleareddown As Boolean = False
         ' Cleared so that declining the clear-down, or an unmatched item, leaves an empty command.
         ' Fill then throws, the catch swallows it and the grid keeps its previous data.
         sqlchoice = ""
@@ -150,7 +150,7 @@ Partial Public Class Form1
                 If MsgBox("Do you wish to clear down Regulator Log in preperation for fresh events?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     sqlchoice = ("Truncate Table [EDTV2].[dbo].[RegulatorLog]")
 
-                    cleararedown = True
+                    cleareddown = True
                 End If
             End If
 
@@ -167,10 +167,10 @@ Partial Public Class Form1
                 SourceConfigtable.SelectCommand.Parameters.AddWithValue("@filterdays", Val(filterdays.Text))
             End If
             notesgrid.ForeColor = Color.Black
-            Dim cmId As New System.Data.SqlClient.SqlCommandBuilder(SourceConfigtable)
+            Dim sbSQL As New System.Data.SqlClient.SqlCommandBuilder(SourceConfigtable)
 
-            cmId.QuotePrefix = "["
-            cmId.QuoteSuffix = "]"
+            sbSQL.QuotePrefix = "["
+            sbSQL.QuoteSuffix = "]"
             Try
                 ' FillSchema runs first so the table carries the source's column types and keys
                 ' before the rows are loaded.
@@ -184,10 +184,10 @@ Partial Public Class Form1
             End Try
 
 
-            ' Setting the selection raises SelectedIndexChanged, which re-enters filterrrlog and
-            ' reloads the now empty log. This outer call then carries on and colours the rows of
-            ' that reload.
-            If cleararedown = True Then
+            ' Setting the selection raises SelectedIndexChanged, which re-enters filterregulatorlog
+            ' and reloads the now empty log. This outer call then carries on and colours the rows
+            ' of that reload.
+            If cleareddown = True Then
                 filterlog.SelectedItem = "Everything"
             End If
 
@@ -229,7 +229,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub filterlog_SelectedIndexChanged(sender As Object, e As EventArgs) Handles filterlog.SelectedIndexChanged
-        filterrrlog()
+        filterregulatorlog()
     End Sub
 
     Public Sub sqlserverformloadscripts()
@@ -342,21 +342,21 @@ Partial Public Class Form1
                 ' for writing.
                 Dim letologstream As New FileStream(progfilepath.Text & "evmeria medical systems ltd\apolloleto\logs\" & Now.ToString("yyyyMMdd") & "_LETO_LOG_File.txt", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Using letologreader As New StreamReader(letologstream)
-                Dim leotologstring As String = ""
+                Dim letologline As String = ""
                 Dim cyclecount As Integer = 0
                 Dim cyclespeed As String = ""
                 Dim totalspeed As Integer = 0
                 Dim speedstart As Integer = 0
                 Do While letologreader.Peek >= 0
-                    leotologstring = letologreader.ReadLine()
+                    letologline = letologreader.ReadLine()
 
-                    If leotologstring.Contains("Loaded files:") Then
+                    If letologline.Contains("Loaded files:") Then
                         cyclecount += 1
                         ' "Loaded files:" itself contains "s:", so LastIndexOf never returns -1
                         ' here. The +3 skips "s:" and one more character, so a line ending "s:
                         ' 450ms. " gives a speed of "450".
-                        speedstart = leotologstring.LastIndexOf("s:") + 3
-                        cyclespeed = leotologstring.Substring(speedstart).Replace("ms. ", "")
+                        speedstart = letologline.LastIndexOf("s:") + 3
+                        cyclespeed = letologline.Substring(speedstart).Replace("ms. ", "")
 
                         ' cyclespeed is converted to Integer implicitly. Any text that is not a
                         ' whole number throws, the catch skips the rest of the file and the
@@ -364,11 +364,11 @@ Partial Public Class Form1
                         ' still closes the reader and its stream.
                         totalspeed += cyclespeed
                     End If
-                    If leotologstring.ToLower.Contains("error") Then
+                    If letologline.ToLower.Contains("error") Then
                         PictureBox6.Image = My.Resources._error
                     End If
 
-                    If leotologstring.ToLower.Contains("no row at position 0") Then
+                    If letologline.ToLower.Contains("no row at position 0") Then
                         PictureBox6.Image = My.Resources._error
                     End If
 
@@ -449,9 +449,9 @@ Partial Public Class Form1
 
                 If File.Exists(postinstallpath.Text & "\data\postgresql.conf") Then
                     Dim postfile As String
-                    Dim sqlwriter As New StreamReader(postinstallpath.Text & "\data\postgresql.conf")
-                    postfile = sqlwriter.ReadToEnd()
-                    sqlwriter.Close()
+                    Dim confreader As New StreamReader(postinstallpath.Text & "\data\postgresql.conf")
+                    postfile = confreader.ReadToEnd()
+                    confreader.Close()
                     ' This is an exact text match, so spacing other than single spaces around "="
                     ' is not recognised.
                     If postfile.ToLower.Contains("max_connections = 600") Then
@@ -633,14 +633,14 @@ Partial Public Class Form1
 
     Private Sub createapolloini_Click(sender As Object, e As EventArgs) Handles createapolloini.Click
         Try
-            Dim ATDSstart As New System.Diagnostics.ProcessStartInfo
+            Dim startinfo As New System.Diagnostics.ProcessStartInfo
             Dim ATDS As New Process
-            ATDSstart.UseShellExecute = True
-            ATDSstart.FileName = "C:\Leto Install\Apollo.ini.Creator.exe"
-            ATDSstart.WindowStyle = ProcessWindowStyle.Normal
+            startinfo.UseShellExecute = True
+            startinfo.FileName = "C:\Leto Install\Apollo.ini.Creator.exe"
+            startinfo.WindowStyle = ProcessWindowStyle.Normal
             ' If the elevation prompt is declined, Process.Start throws and the message is shown.
-            ATDSstart.Verb = "runas"
-            Process.Start(ATDSstart)
+            startinfo.Verb = "runas"
+            Process.Start(startinfo)
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -126,26 +126,26 @@ Partial Public Class Form1
 
     Private Sub Label54_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label54.Click
         Dim trycounter As Integer = 2
-        Dim A3connection As New NpgsqlConnection()
-        Dim A3command As New NpgsqlCommand()
+        Dim pgconnection As New NpgsqlConnection()
+        Dim pgcommand As New NpgsqlCommand()
         Dim connectionstring As String
         Dim ds As New DataSet
         Try
             If natcode.Text.ToLower.Contains("z") Then
                 connectionstring = postgresconnectinstring
-                A3connection.ConnectionString = connectionstring
-                A3connection.Open()
-                A3command.Connection = A3connection
-                A3command.CommandType = CommandType.Text
-                A3command.CommandText = TextBox9.Text
-                Dim da As New NpgsqlDataAdapter(A3command)
+                pgconnection.ConnectionString = connectionstring
+                pgconnection.Open()
+                pgcommand.Connection = pgconnection
+                pgcommand.CommandType = CommandType.Text
+                pgcommand.CommandText = TextBox9.Text
+                Dim da As New NpgsqlDataAdapter(pgcommand)
                 da.Fill(ds)
-                A3connection.Close()
+                pgconnection.Close()
                 MsgBox("ENCRYPTSTR is now 100 Characters Long", MsgBoxStyle.Information)
                 Form1_Load(sender, e)
             End If
         Catch ex As Exception
-            A3connection.Close()
+            pgconnection.Close()
             MsgBox(ex.Message & vbCrLf & " Failed to change ENCRYPTSTR to 100 characters")
         End Try
         Try
@@ -213,15 +213,15 @@ trymakingchanges:
             Dim contentsupdated As Boolean
             contentsupdated = False
             If IO.File.Exists(postinstallpath.Text & "\data\pg_hba.conf") Then
-                Dim reader2 As New StreamReader(postinstallpath.Text & "\data\pg_hba.conf")
-                Dim contents2 As String = reader2.ReadToEnd
+                Dim reader As New StreamReader(postinstallpath.Text & "\data\pg_hba.conf")
+                Dim contents As String = reader.ReadToEnd
                 Dim newtext As String = "host" & vbTab & "all" & vbTab & vbTab & "all" & vbTab & vbTab & "0.0.0.0/0" & vbTab & vbTab & "md5"
-                reader2.Close()
-                If contents2.Contains("0.0.0.0/0") = False Then
-                    Dim writer2 As New StreamWriter(postinstallpath.Text & "\data\pg_hba.conf")
-                    writer2.Write(contents2 & vbCrLf & newtext)
+                reader.Close()
+                If contents.Contains("0.0.0.0/0") = False Then
+                    Dim writer As New StreamWriter(postinstallpath.Text & "\data\pg_hba.conf")
+                    writer.Write(contents & vbCrLf & newtext)
                     contentsupdated = True
-                    writer2.Close()
+                    writer.Close()
                 End If
             End If
             If contentsupdated = False Then

@@ -23,9 +23,9 @@ Partial Public Class Form1
                 ' An existing batch file is never overwritten. A change to the deltempstuff text
                 ' only reaches disk once C:\tempclean.bat has been deleted.
                 If Not File.Exists("C:\tempclean.bat") Then
-                    Dim sr As New StreamWriter("C:\tempclean.bat")
-                    sr.Write(deltempstuff.Text)
-                    sr.Close()
+                    Dim sw As New StreamWriter("C:\tempclean.bat")
+                    sw.Write(deltempstuff.Text)
+                    sw.Close()
                 End If
                 ' Shell starts the batch file hidden and returns without waiting, so the regsvr32
                 ' calls below can run while it is still working.
@@ -134,18 +134,18 @@ Partial Public Class Form1
         PictureBox22.Image = My.Resources.Red_Battle_X
 
         Dim regulatoroutbound As Boolean
-        Dim awsouboundfromedt As Boolean
+        Dim awsoutboundfromedt As Boolean
 
         ' The port 22 test only runs when LTEENABLED is True; the port 443 test always runs.
         If LTEENABLED = True Then
 
             Try
                 Dim myPort As Integer = 22
-                Dim myIP As String = "provider.emishealthinsights.co.uk"
+                Dim myHost As String = "provider.emishealthinsights.co.uk"
 
                 ' The result is compared as text, so this works whether IsPortOpen returns a
                 ' Boolean or the string "True".
-                If IsPortOpen(myIP, myPort).ToString.ToLower.Contains("true") Then
+                If IsPortOpen(myHost, myPort).ToString.ToLower.Contains("true") Then
                     PictureBox24.Image = My.Resources._20070211135919_Green_tick
                     regulatoroutbound = True
                 End If
@@ -161,15 +161,15 @@ Partial Public Class Form1
         Try
 
             Dim myPort As Integer = 443
-            Dim myIP As String = "sftp.vendor-cloud.example"
+            Dim myHost As String = "sftp.vendor-cloud.example"
 
-            If IsPortOpen(myIP, myPort).ToString.ToLower.Contains("true") Then
+            If IsPortOpen(myHost, myPort).ToString.ToLower.Contains("true") Then
                 PictureBox22.Image = My.Resources._20070211135919_Green_tick
-                awsouboundfromedt = True
+                awsoutboundfromedt = True
             End If
         Catch
         End Try
-        If awsouboundfromedt = False Then
+        If awsoutboundfromedt = False Then
             errorslogged = errorslogged & "Cannot connect outbound to sftp.vendor-cloud.example on Port 443" & vbNewLine
         End If
     End Sub
@@ -379,7 +379,7 @@ Partial Public Class Form1
         Try
             ' A count of 0 or Nothing also takes this branch. More than one service is shown green
             ' without any status being checked.
-            If foundpostgesservices <= 1 Then
+            If foundpostgresservices <= 1 Then
 
 
                 ServiceController1.MachineName = Environment.MachineName.ToString
@@ -428,12 +428,12 @@ Partial Public Class Form1
 
         'track specific processes
         Try
-            Dim pr() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcesses
+            Dim processes() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcesses
             ' The list is rebuilt every tick, so the selection is kept and restored when the same
             ' name is still running.
-            Dim holdme = tasksrunning.SelectedItem
+            Dim selectedtask = tasksrunning.SelectedItem
             tasksrunning.Items.Clear()
-            For Each p As Process In pr '  holds processes inside pr
+            For Each p As Process In processes
 
                 If p.ProcessName.ToLower.Contains("windowsshutdowndetection") Then
                     If Not tasksrunning.Items.Contains(p.ProcessName) Then
@@ -529,8 +529,8 @@ Partial Public Class Form1
 
             Next
 
-            If tasksrunning.Items.Contains(holdme) Then
-                tasksrunning.SelectedItem = holdme
+            If tasksrunning.Items.Contains(selectedtask) Then
+                tasksrunning.SelectedItem = selectedtask
 
             End If
 

@@ -412,15 +412,15 @@ Partial Public Class Form1
             Try
                 ' GetFiles lists the whole tree before the loop starts. A missing folder throws
                 ' here and leaves the "No SRManifest Found" text.
-                For Each File As String In System.IO.Directory.GetFiles(exportpath, "*", SearchOption.AllDirectories)
-                    If File.Contains(natcode.Text) Then
+                For Each foundFile As String In System.IO.Directory.GetFiles(exportpath, "*", SearchOption.AllDirectories)
+                    If foundFile.Contains(natcode.Text) Then
                     End If
                     loops = loops + 1
-                    If File.ToLower.Contains("srmanifest.csv") Then
+                    If foundFile.ToLower.Contains("srmanifest.csv") Then
 
                         manifestfoundint = manifestfoundint + 1
                         Dim manifestinfo As System.IO.FileInfo
-                        manifestinfo = My.Computer.FileSystem.GetFileInfo(File)
+                        manifestinfo = My.Computer.FileSystem.GetFileInfo(foundFile)
                         manifestfoundlabel.Text = "Found SRManifest: " & manifestinfo.LastWriteTime.ToString
                         manifestfoundlabel.ForeColor = Drawing.Color.FromArgb(91, 192, 222)
 

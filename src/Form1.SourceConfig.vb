@@ -74,11 +74,11 @@ Partial Public Class Form1
                             ' never when it is msiexec. An exception from one Kill ends the scan
                             ' for that entry, and the taskkill pass below goes over the list
                             ' again.
-                            For Each instance As Process In Process.GetProcesses()
-                                If instance.ProcessName.Contains(tasksrunning.SelectedItem) AndAlso (instance.ProcessName.ToString.ToLower.Contains("msiexec") = False) Then
-                                    instance.Kill()
+                            For Each proc As Process In Process.GetProcesses()
+                                If proc.ProcessName.Contains(tasksrunning.SelectedItem) AndAlso (proc.ProcessName.ToString.ToLower.Contains("msiexec") = False) Then
+                                    proc.Kill()
                                 End If
-                            Next instance
+                            Next proc
                         Catch ex As Exception
                         End Try
                     Next
@@ -233,7 +233,7 @@ Partial Public Class Form1
         If sourceconfigloaded = False Then
             Try
                 If sqlserver.Text.ToLower.Contains("running") Then
-                    ' RegulatorLog is not loaded here. The filterrrlog call below handles it.
+                    ' RegulatorLog is not loaded here. The filterregulatorlog call below handles it.
                     If (sqlservercombo.SelectedItem = "RegulatorLog") = False Then
                         oCon = New SqlConnection
                         oCon.ConnectionString = sqlserverstringpassword.Text
@@ -267,7 +267,7 @@ Partial Public Class Form1
             Button29.Visible = True
             filterlog.Visible = True
             filterlog.SelectedItem = "Everything"
-            filterrrlog()
+            filterregulatorlog()
         Else
             notesgrid.Visible = True
             filterdays.Visible = False
@@ -349,17 +349,17 @@ Partial Public Class Form1
             Try
                 ' The running a3data, csdispatc and aputil processes are killed before the clients
                 ' are started again.
-                For Each instance As Process In Process.GetProcesses()
-                    If instance.ProcessName.ToLower.Contains("a3data") Then
-                        instance.Kill()
+                For Each proc As Process In Process.GetProcesses()
+                    If proc.ProcessName.ToLower.Contains("a3data") Then
+                        proc.Kill()
                     End If
-                    If instance.ProcessName.ToLower.Contains("csdispatc") Then
-                        instance.Kill()
+                    If proc.ProcessName.ToLower.Contains("csdispatc") Then
+                        proc.Kill()
                     End If
-                    If instance.ProcessName.ToLower.Contains("aputil") Then
-                        instance.Kill()
+                    If proc.ProcessName.ToLower.Contains("aputil") Then
+                        proc.Kill()
                     End If
-                Next instance
+                Next proc
             Catch ex As Exception
             End Try
             Try
@@ -379,7 +379,7 @@ Partial Public Class Form1
     End Sub
     Private Sub PictureBox12_Click(sender As Object, e As EventArgs) Handles PictureBox12.Click
         If clinsys.Text.ToLower.Contains("leto") Then
-            Dim Correctfile As Boolean = False
+            Dim aliasfound As Boolean = False
             Try
                 If System.IO.File.Exists("C:\apolloshared\selvoto\999emisweb\PARAMS.INI") = False Then
                     ' File.Create returns an open stream. It must be closed, or the new empty file
@@ -397,17 +397,17 @@ Partial Public Class Form1
                     ' The match is case-insensitive on any line. The alias line is only appended
                     ' when no line contains "alias", so repeated clicks do not add duplicates.
                     If line.ToLower.Contains("alias") Then
-                        Correctfile = True
+                        aliasfound = True
                     End If
                 Next
-                If Correctfile = False Then
+                If aliasfound = False Then
                     Dim sr2 As System.IO.StreamReader
                     sr2 = New System.IO.StreamReader("C:\windows\Sqshosts.ini")
-                    Dim dummyfile As String = sr2.ReadToEnd()
+                    Dim contents As String = sr2.ReadToEnd()
                     sr2.Close()
                     Dim sw As System.IO.StreamWriter
                     sw = New System.IO.StreamWriter("C:\windows\Sqshosts.ini")
-                    sw.Write(dummyfile & vbNewLine & "Alias=LetoPostGreSQL")
+                    sw.Write(contents & vbNewLine & "Alias=LetoPostGreSQL")
                     sw.Close()
                 End If
             Catch ex As Exception
@@ -438,15 +438,15 @@ Partial Public Class Form1
             End Try
         Else
             Try
-                Dim onewrapper As New System.Diagnostics.ProcessStartInfo
+                Dim startinfo As New System.Diagnostics.ProcessStartInfo
                 Dim proc As New System.Diagnostics.Process()
                 ' Verb "runas" only takes effect with UseShellExecute set to True. Cancelling the
                 ' elevation prompt throws, and the message is shown.
-                onewrapper.UseShellExecute = True
-                onewrapper.FileName = progfilepath.Text & "Selvoto\SQLSuite\appremsqlsuite.exe"
-                onewrapper.WindowStyle = ProcessWindowStyle.Normal
-                onewrapper.Verb = "runas"
-                Process.Start(onewrapper)
+                startinfo.UseShellExecute = True
+                startinfo.FileName = progfilepath.Text & "Selvoto\SQLSuite\appremsqlsuite.exe"
+                startinfo.WindowStyle = ProcessWindowStyle.Normal
+                startinfo.Verb = "runas"
+                Process.Start(startinfo)
                 Exit Sub
             Catch ex As Exception
                 MsgBox(ex.Message)

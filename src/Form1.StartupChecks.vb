@@ -88,7 +88,7 @@ Partial Public Class Form1
     Private vernow As Object = "SupportConsole"
     Dim liveerror As Object = ""
     Private Systemonesourceconfigpath As Object = ""
-    Dim foundpostgesservices As Object = 0
+    Dim foundpostgresservices As Object = 0
     Private passwordfoundsqlserver As Object = ""
     Dim proxyclicked As Object = False
     Dim checkgpg As Object = False
@@ -97,7 +97,7 @@ Partial Public Class Form1
     Dim errorslogged As Object = ""
     Dim whattablesarenotbulked As Object = ""
     Dim whatloadedok As Object = ""
-    Dim passfile2 As Object = "UNKNOWN"
+    Dim pgpassline As Object = "UNKNOWN"
     Dim ispostgresok As Object = False
     Dim getridofletter As Object = False
     Dim startdotnetcheck As Object = False
@@ -194,12 +194,12 @@ Partial Public Class Form1
             Dim y As Integer = 0
             Dim hostorgtoread As String = ""
             Try
-                For Each row2 As DataGridViewRow In Me.postgresdatasizegrid.Rows
+                For Each row As DataGridViewRow In Me.postgresdatasizegrid.Rows
                     ' A row whose first cell is Nothing throws here, and the inner Catch ends the
                     ' scan without adding any message.
-                    If Not row2.IsNewRow AndAlso row2.Cells(0).Value.ToString.Length > 2 Then
+                    If Not row.IsNewRow AndAlso row.Cells(0).Value.ToString.Length > 2 Then
                         y = y + 1
-                        hostorgtoread = row2.Cells(0).Value.ToString
+                        hostorgtoread = row.Cells(0).Value.ToString
                     End If
                 Next
                 If y > 1 Then errorslogged = errorslogged & " - Multiple Host Organisations Found!" & vbNewLine
@@ -229,40 +229,40 @@ Partial Public Class Form1
             ListBox1.Items.Clear()
             ListBox3.Items.Clear()
             PictureBox28.Image = My.Resources._20070211135919_Green_tick
-            Dim objRequest2 As System.Net.HttpWebRequest
-            Dim objResponse2 As System.Net.HttpWebResponse
-            Dim objSR2 As System.IO.StreamReader
+            Dim objRequest As System.Net.HttpWebRequest
+            Dim objResponse As System.Net.HttpWebResponse
+            Dim objSR As System.IO.StreamReader
 
 
-            objRequest2 = System.Net.HttpWebRequest.Create(downloadtextfile)
-            objResponse2 = objRequest2.GetResponse
-            objSR2 = New System.IO.StreamReader(objResponse2.GetResponseStream())
+            objRequest = System.Net.HttpWebRequest.Create(downloadtextfile)
+            objResponse = objRequest.GetResponse
+            objSR = New System.IO.StreamReader(objResponse.GetResponseStream())
 
-            downloadlinksfound.Text = objSR2.ReadToEnd()
-            objResponse2.Close()
-            Dim fileString2 As String = downloadlinksfound.Text
+            downloadlinksfound.Text = objSR.ReadToEnd()
+            objResponse.Close()
+            Dim fileString As String = downloadlinksfound.Text
 
-            ' Each branch starts again from fileString2, so when several system checks match, only
+            ' Each branch starts again from fileString, so when several system checks match, only
             ' the last matching branch's replacements are kept.
             If clinsys.Text = "INPS IM1" Then
-                downloadlinksfound.Text = fileString2.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-INPS.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-INPS.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
             If clinsys.Text = "EMIS IM1" Then
-                downloadlinksfound.Text = fileString2.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-EMIS.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-EMIS.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
             If clinsys.Text = "TPP IM1" Then
-                downloadlinksfound.Text = fileString2.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-TPP.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-TPP.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
             If clinsys.Text.ToLower.Contains("leto") Then
-                downloadlinksfound.Text = fileString2.ToString.Replace("updatepatchexe", "EvmeriaUpdate-LETO.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaUpdate-LETO.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
 
             If clinsys.Text.Contains("Micro") Then
-                downloadlinksfound.Text = fileString2.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-Microtest.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-Microtest.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
 
@@ -314,8 +314,8 @@ Partial Public Class Form1
         installver = vernow & clinsys.Text
 
         Try
-            Dim ipCheck As New supportconrefN3.IMKeyDeliveryService
-            ipCheck.ReportInstallResult(natcode.Text, clinsysid, installver, True, installiomessage.Text)
+            Dim reportservice As New supportconrefN3.IMKeyDeliveryService
+            reportservice.ReportInstallResult(natcode.Text, clinsysid, installver, True, installiomessage.Text)
 
         Catch s As Exception
             MsgBox(s.Message)
@@ -352,31 +352,31 @@ Partial Public Class Form1
         downloadlinkforv = "http://www.support-host.example/downloads/im1/archive/latestversions.txt"
 
         Try
-            Dim objRequest4 As System.Net.HttpWebRequest
-            Dim objResponse4 As System.Net.HttpWebResponse
-            Dim FileString4 As String
-            objRequest4 = System.Net.HttpWebRequest.Create(downloadlinkforv)
+            Dim objRequest As System.Net.HttpWebRequest
+            Dim objResponse As System.Net.HttpWebResponse
+            Dim fileString As String
+            objRequest = System.Net.HttpWebRequest.Create(downloadlinkforv)
             ' Five-second timeout, so an unreachable host stalls the form for at most about that
             ' long before the Catch.
-            objRequest4.Timeout = 5000
-            objRequest4.KeepAlive = False
-            objResponse4 = objRequest4.GetResponse
-            Dim reader2 = New StreamReader(objResponse4.GetResponseStream())
-            FileString4 = reader2.ReadToEnd()
-            objResponse4.Close()
+            objRequest.Timeout = 5000
+            objRequest.KeepAlive = False
+            objResponse = objRequest.GetResponse
+            Dim reader = New StreamReader(objResponse.GetResponseStream())
+            fileString = reader.ReadToEnd()
+            objResponse.Close()
 
-            readinfiles.Text = FileString4
+            readinfiles.Text = fileString
 
             ' The last line containing the clinical system name, compared case-insensitively, is
             ' the one checked against the installed version. A "TPP Schema " line sets
             ' srtablesneeded to the rest of that line.
-            For Each line24 As String In Me.readinfiles.Lines
-                If line24.ToString.ToLower.Contains(clinsys.Text.ToLower) Then
-                    downloadtextfileresults = line24
+            For Each line As String In Me.readinfiles.Lines
+                If line.ToString.ToLower.Contains(clinsys.Text.ToLower) Then
+                    downloadtextfileresults = line
                 End If
 
-                If line24.ToString.Contains("TPP Schema ") Then
-                    srtablesneeded = line24.Replace("TPP Schema ", "")
+                If line.ToString.Contains("TPP Schema ") Then
+                    srtablesneeded = line.Replace("TPP Schema ", "")
                 End If
 
             Next
@@ -461,14 +461,14 @@ Partial Public Class Form1
         Me.Refresh()
         apollomedrunning = False
         postgresrunning = False
-        foundpostgesservices = 0
+        foundpostgresservices = 0
         Try
             Dim services As ServiceProcess.ServiceController() = ServiceProcess.ServiceController.GetServices
             For i As Integer = 0 To services.Length - 1
                 ' Every service whose name contains "postgres" is counted, but only the last one
                 ' found is checked for status.
                 If services(i).ServiceName.ToString.ToLower.Contains("postgres") Then
-                    foundpostgesservices = foundpostgesservices + 1
+                    foundpostgresservices = foundpostgresservices + 1
                     postgresservicenamefound = services(i).ServiceName
                 End If
 
@@ -513,34 +513,34 @@ Partial Public Class Form1
     Public Sub deleteandcreateedtv2()
         ' Replace changes every "EDTV2" in the connection string, not only the Initial Catalog
         ' value.
-        Dim cs1 As String = sqlserverstringpassword.Text.Replace("EDTV2", "master")
-        Dim conn1 As SqlConnection = New SqlConnection(cs1)
+        Dim cs As String = sqlserverstringpassword.Text.Replace("EDTV2", "master")
+        Dim conn As SqlConnection = New SqlConnection(cs)
 
         Try
-            conn1.Open()
+            conn.Open()
             Dim sql1 As String = TextBox13.Text
             Dim com As SqlCommand = New SqlCommand()
             com.CommandText = sql1
             com.CommandType = CommandType.Text
             ' The string "30" converts to an Integer timeout of 30 seconds.
             com.CommandTimeout = "30"
-            com.Connection = conn1
+            com.Connection = conn
             Dim dt As DataTable = New DataTable()
             dt.Load(com.ExecuteReader())
             com.Dispose()
             com = Nothing
-            conn1.Close()
+            conn.Close()
             Me.notesgrid.Visible = False
             MsgBox("Deleted EDTV2 DB Successfully", MsgBoxStyle.Information)
 
         Catch ex As Exception
             ' SqlConnection.Close is harmless on an already closed connection, so the repeated
             ' Close calls here and in Finally do no harm.
-            conn1.Close()
+            conn.Close()
 
             MsgBox(ex.Message + " delete EDTV2")
         Finally
-            conn1.Close()
+            conn.Close()
         End Try
 
     End Sub

@@ -442,7 +442,7 @@ Partial Public Class Form1
 
         ' The field is untyped. Nothing compares as 0, so the action is refused only when more
         ' than one service was counted. The reason goes to errorslogged, not to a message box.
-        If foundpostgesservices > 1 Then
+        If foundpostgresservices > 1 Then
             errorslogged = errorslogged & " - More than 1 PostGres Service is running, please manage the service status via Services.msc" & vbNewLine
             Exit Sub
         End If

@@ -105,15 +105,15 @@ Partial Public Class Form1
     End Sub
 
     Private Sub sqlservertick_DoubleClick(sender As Object, e As EventArgs) Handles sqlservertick.DoubleClick
-        Dim SQLserverpass As String
-        SQLserverpass = InputBox("Whats the SQLServer new password?", "Password", "Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=")
-        sqlserverstringpassword.Text = SQLserverpass + ";Connection Timeout=5"
+        Dim typedconnection As String
+        typedconnection = InputBox("Whats the SQLServer new password?", "Password", "Data Source=.\APOLLOMED;Initial Catalog=EDTV2;user id=sa;password=")
+        sqlserverstringpassword.Text = typedconnection + ";Connection Timeout=5"
         MsgBox(sqlserverstringpassword.Text)
-        If SQLserverpass.Contains("password=") Then passwordfoundsqlserver = SQLserverpass.Substring(SQLserverpass.LastIndexOf("password=") + 9)
+        If typedconnection.Contains("password=") Then passwordfoundsqlserver = typedconnection.Substring(typedconnection.LastIndexOf("password=") + 9)
     End Sub
 
     Private Sub Button29_Click(sender As Object, e As EventArgs) Handles Button29.Click
-        filterrrlog()
+        filterregulatorlog()
     End Sub
 
 
@@ -275,20 +275,20 @@ Partial Public Class Form1
                 End Try
                 Try
                     Dim files = System.IO.Directory.GetFiles("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Startup\", "*", System.IO.SearchOption.AllDirectories)
-                    For Each i In files
+                    For Each startupfile In files
 
-                        If i.ToLower.Contains("a3data") = True Then
-                            System.IO.File.Delete(i)
+                        If startupfile.ToLower.Contains("a3data") = True Then
+                            System.IO.File.Delete(startupfile)
                         End If
 
-                        If i.ToLower.Contains("a2client") = True Then
-                            System.IO.File.Delete(i)
+                        If startupfile.ToLower.Contains("a2client") = True Then
+                            System.IO.File.Delete(startupfile)
                         End If
-                        If i.ToLower.Contains("a2 client") = True Then
-                            System.IO.File.Delete(i)
+                        If startupfile.ToLower.Contains("a2 client") = True Then
+                            System.IO.File.Delete(startupfile)
                         End If
-                        If i.ToLower.Contains("a3 data") = True Then
-                            System.IO.File.Delete(i)
+                        If startupfile.ToLower.Contains("a3 data") = True Then
+                            System.IO.File.Delete(startupfile)
                         End If
                     Next
                     MsgBox("A3 and A2 startup links deleted successfully", MsgBoxStyle.Information)
@@ -306,13 +306,13 @@ Partial Public Class Form1
                 postgresdetails(postgresconnectinstring, "alter user evmeria WITH ENCRYPTED PASSWORD 'ChangeMe1'")
                 MsgBox("Password Reset Successfully.  Password has 1 at the end", MsgBoxStyle.Information)
                 Try
-                    Dim psig As New ProcessStartInfo
+                    Dim startinfo As New ProcessStartInfo
                     Dim P As New Process
-                    psig.UseShellExecute = True
-                    psig.FileName = progfilepath.Text + "Apollosoft\SQLSuite\appremsqlsuite.exe"
-                    psig.WindowStyle = ProcessWindowStyle.Normal
-                    psig.Verb = "runas"
-                    Process.Start(psig)
+                    startinfo.UseShellExecute = True
+                    startinfo.FileName = progfilepath.Text + "Apollosoft\SQLSuite\appremsqlsuite.exe"
+                    startinfo.WindowStyle = ProcessWindowStyle.Normal
+                    startinfo.Verb = "runas"
+                    Process.Start(startinfo)
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try

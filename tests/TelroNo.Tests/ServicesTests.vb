@@ -38,7 +38,7 @@ Public Class ServicesTests
         files.Add("\Apollosoft\sqlsuite\IM1WEB.ini", "")
         Dim console = StartConsole(files)
         OnUi(Sub()
-                 Assert.Equal(1, CInt(Field(console, "foundpostgesservices")))
+                 Assert.Equal(1, CInt(Field(console, "foundpostgresservices")))
                  Assert.Equal("postgresql", CStr(Field(console, "postgresservicenamefound")))
                  Assert.True(CBool(Field(console, "postgresrunning")))
                  ' Set only by postgresscripts' database checks, which run when postgresrunning is True.
