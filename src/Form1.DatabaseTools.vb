@@ -59,7 +59,7 @@ Partial Public Class Form1
                         Dim psql As New Process
                         Dim psqlinfo As New ProcessStartInfo
 
-                        Dim psqlarguments As String = Convert.ToString("/C " & Chr(34) & postgresexelocation & Chr(34) & " -h localhost -U postgres -f C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql -o C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.log --no-password")
+                        Dim psqlarguments As String = "/C " & Chr(34) & postgresexelocation & Chr(34) & " -h localhost -U postgres -f C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.sql -o C:\apolloshared\CREATE_AND_POPULATE_IM1TPP.log --no-password"
 
                         'POSTGRES TOOLS PARSING
                         psqlinfo.WindowStyle = ProcessWindowStyle.Normal
@@ -274,7 +274,6 @@ Partial Public Class Form1
 
         Try
             If File.Exists(downloadpathstring & downloadfilenamestring) Then
-                System.Diagnostics.FileVersionInfo.GetVersionInfo(downloadpathstring & downloadfilenamestring)
                 Dim myversionDetails As FileVersionInfo
                 myversionDetails = System.Diagnostics.FileVersionInfo.GetVersionInfo(downloadpathstring & downloadfilenamestring)
                 Dim fileversion As String = myversionDetails.FileVersion
@@ -326,12 +325,9 @@ GoNext:
         Dim edtv2connection As SqlClient.SqlConnection
         edtv2connection = New SqlClient.SqlConnection(sqlserverstringpassword.Text)
 
-        Dim sql As String = ""
         Try
-            sql = sqlneedsrunning
-
             'Sql Adapter
-            Dim adapter As New SqlDataAdapter(sql, edtv2connection)
+            Dim adapter As New SqlDataAdapter(sqlneedsrunning, edtv2connection)
             Dim ds As DataSet = New DataSet
             adapter.Fill(ds, "dummyfill")
             Try
@@ -391,8 +387,7 @@ GoNext:
         Dim myIm1EnquiryCommand As New NpgsqlCommand
         Dim myNpgsqlConnection As New NpgsqlConnection
         Try
-            Dim sqlconn As String = connectionstring
-            myNpgsqlConnection.ConnectionString = sqlconn
+            myNpgsqlConnection.ConnectionString = connectionstring
             myNpgsqlConnection.Open()
             myIm1EnquiryCommand.Connection = myNpgsqlConnection
             myIm1EnquiryCommand.CommandType = CommandType.Text
@@ -404,7 +399,7 @@ GoNext:
 
             myNpgsqlConnection.Close()
 
-            If sqltorun.ToString.Contains("SRNDOptOutPreference") Then
+            If sqltorun.Contains("SRNDOptOutPreference") Then
                 optoutlabel.Visible = True
                 Dim myrows As Integer = 0
                 Try
@@ -433,7 +428,7 @@ GoNext:
         Catch myerror As Exception
             TextBox21.Text = TextBox21.Text & myerror.Message & vbCrLf
 
-            If sqltorun.ToString.Contains("SRNDOptOutPreference") Then
+            If sqltorun.Contains("SRNDOptOutPreference") Then
                 optoutlabel.Text = "OptOut: N/A"
                 errorslogged = errorslogged & myerror.Message & vbCrLf
             End If
@@ -451,7 +446,7 @@ GoNext:
             Try
                 If regulatorservice.Text.ToLower.Contains("running") Then
                     For Each searchdirectory As String In Directory.GetDirectories("C:\Program Files (x86)\Apollosoft\EDT")
-                        If searchdirectory.ToString.Contains("shadowCachesFTPSource") Then
+                        If searchdirectory.Contains("shadowCachesFTPSource") Then
 
                             dotnetrunningjoblabel.ForeColor = Color.White
                             dotnetjobfound = True
@@ -462,7 +457,7 @@ GoNext:
                         End If
 
                         If searchdirectory.ToLower.Contains("shadowcache") AndAlso searchdirectory.ToLower.Contains("]") Then
-                            dotnetrunningjoblabel.Text = searchdirectory.ToString.Replace("shadowCache", "").Replace("C:\Program Files (x86)\Apollosoft\EDT\", "").Replace("__", "")
+                            dotnetrunningjoblabel.Text = searchdirectory.Replace("shadowCache", "").Replace("C:\Program Files (x86)\Apollosoft\EDT\", "").Replace("__", "")
                             Try
                                 dotnetrunningjoblabel.Text = dotnetrunningjoblabel.Text.Substring(dotnetrunningjoblabel.Text.LastIndexOf("]") + 1)
 

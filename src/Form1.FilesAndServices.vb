@@ -204,7 +204,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub regulatorservice_Click_1(sender As Object, e As EventArgs) Handles regulatorservice.Click, letoservice.Click
         Try
-            ServiceController2.MachineName = Environment.MachineName.ToString
+            ServiceController2.MachineName = Environment.MachineName
             ServiceController2.ServiceName = "EvmeriaRegulator"
             If sender Is letoservice Then ServiceController2.ServiceName = "Evmeria Leto"
             ServiceController2.Refresh()
@@ -227,7 +227,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub a3client_Click_1(sender As Object, e As EventArgs) Handles a3client.Click
         Try
-            ServiceController2.MachineName = Environment.MachineName.ToString
+            ServiceController2.MachineName = Environment.MachineName
             ServiceController2.ServiceName = "A3Client"
             ServiceController2.Refresh()
             If ServiceController2.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then
@@ -305,7 +305,7 @@ Partial Public Class Form1
                 Try
                     ' taskkill then targets the exact image name with ".exe" appended; quote
                     ' characters are removed so the argument stays a single quoted token.
-                    Shell("taskkill /s " & Environment.MachineName.ToString & " /f /im """ & tasksrunning.SelectedItem.ToString.Replace(Chr(34), "") & ".exe" & Chr(34), AppWinStyle.MinimizedFocus, False)
+                    Shell("taskkill /s " & Environment.MachineName & " /f /im """ & tasksrunning.SelectedItem.ToString.Replace(Chr(34), "") & ".exe" & Chr(34), AppWinStyle.MinimizedFocus, False)
                 Catch ex As Exception
 
                 End Try
@@ -497,8 +497,6 @@ Partial Public Class Form1
 
         Try
             Dim myProcessInfo As New ProcessStartInfo
-            Dim myProcess As Process
-            myProcess = New Process
             ' The "runas" verb only brings up the elevation prompt when UseShellExecute is True.
             myProcessInfo.UseShellExecute = True
             myProcessInfo.FileName = progfilepath.Text & "Apollosoft\SQLSuite\appremsqlsuite.exe"
@@ -515,8 +513,6 @@ Partial Public Class Form1
 
         Try
             Dim myProcessInfo As New ProcessStartInfo
-            Dim myProcess As Process
-            myProcess = New Process
             myProcessInfo.UseShellExecute = True
             myProcessInfo.FileName = "C:\Leto Install\LETO-EMISServiceConfigUpdate.exe"
             myProcessInfo.WindowStyle = ProcessWindowStyle.Normal

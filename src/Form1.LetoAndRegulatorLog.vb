@@ -17,12 +17,12 @@ Partial Public Class Form1
 
             ' Integer division truncates to whole gigabytes: 10.9 GB shows as 10GB, and 9.99 GB
             ' counts as 9 for the under-10 warning below.
-            diskspace.Text = "Disk Space: " & CStr(drive.TotalFreeSpace \ 1024 \ 1024 \ 1024) & "GB"
+            diskspace.Text = "Disk Space: " & drive.TotalFreeSpace \ 1024 \ 1024 \ 1024 & "GB"
             ' Half the free space in kilobytes: 40 GB free (42,949,672,960 bytes) gives
             ' 20,971,520.
-            spacehalf = CStr(drive.TotalFreeSpace \ 1024 \ 2)
+            spacehalf = drive.TotalFreeSpace \ 1024 \ 2
 
-            If CDbl(CStr(drive.TotalFreeSpace \ 1024 \ 1024 \ 1024)) < 10 Then
+            If drive.TotalFreeSpace \ 1024 \ 1024 \ 1024 < 10 Then
                 diskspacetick.Image = My.Resources.warning
             End If
 
@@ -33,7 +33,7 @@ Partial Public Class Form1
         End Try
 
         Try
-            machinename.Text = Environment.MachineName.ToString.Trim
+            machinename.Text = Environment.MachineName.Trim
 
         Catch ex As Exception
 
@@ -124,21 +124,21 @@ Partial Public Class Form1
             If filterlog.SelectedItem = "Error" Then
 
 
-                sqlchoice = ("SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where LogType = 'Error' and TimeStamp > DATEADD(day,-@filterdays,getdate())  order by TimeStamp desc")
+                sqlchoice = "SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where LogType = 'Error' and TimeStamp > DATEADD(day,-@filterdays,getdate())  order by TimeStamp desc"
             End If
             If filterlog.SelectedItem = "Warning" Then
 
-                sqlchoice = ("SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where LogType = 'Warning' and TimeStamp > DATEADD(day,-@filterdays,getdate())  order by TimeStamp desc")
+                sqlchoice = "SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where LogType = 'Warning' and TimeStamp > DATEADD(day,-@filterdays,getdate())  order by TimeStamp desc"
             End If
             If filterlog.SelectedItem = "Everything" Then
-                sqlchoice = ("SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where TimeStamp > DATEADD(day,-@filterdays,getdate()) order by TimeStamp desc")
+                sqlchoice = "SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where TimeStamp > DATEADD(day,-@filterdays,getdate()) order by TimeStamp desc"
 
             End If
             If filterlog.SelectedItem = "Success" Then
-                sqlchoice = ("SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where LogType like '%success%' and TimeStamp > DATEADD(day,-@filterdays,getdate())  order by TimeStamp desc")
+                sqlchoice = "SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where LogType like '%success%' and TimeStamp > DATEADD(day,-@filterdays,getdate())  order by TimeStamp desc"
             End If
             If filterlog.SelectedItem = "Information" Then
-                sqlchoice = ("SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where LogType like '%Information%' and TimeStamp > DATEADD(day,-@filterdays,getdate())  order by TimeStamp desc")
+                sqlchoice = "SELECT * FROM [EDTV2].[dbo].[RegulatorLog] where LogType like '%Information%' and TimeStamp > DATEADD(day,-@filterdays,getdate())  order by TimeStamp desc"
             End If
             If filterlog.SelectedItem = "Manual SQL" Then
                 TextBox11.Visible = True
@@ -148,7 +148,7 @@ Partial Public Class Form1
             End If
             If filterlog.SelectedItem = "Clear Regulator Log" Then
                 If MsgBox("Do you wish to clear down Regulator Log in preperation for fresh events?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    sqlchoice = ("Truncate Table [EDTV2].[dbo].[RegulatorLog]")
+                    sqlchoice = "Truncate Table [EDTV2].[dbo].[RegulatorLog]"
 
                     cleareddown = True
                 End If
@@ -288,7 +288,7 @@ Partial Public Class Form1
 
     Private Sub apollodatacollect_Click(sender As Object, e As EventArgs) Handles apollodatacollect.Click
         Try
-            ServiceController2.MachineName = Environment.MachineName.ToString
+            ServiceController2.MachineName = Environment.MachineName
             ServiceController2.ServiceName = "EvmeriaDataCollection"
             ServiceController2.Refresh()
             ' Any status other than Stopped, including pending states, counts as running and is
@@ -379,9 +379,9 @@ Partial Public Class Form1
 
                 ' Example: 3 cycles totalling 4500 ms give 1.50 secs. With no "Loaded files:"
                 ' lines this is 0/0 in floating point, which gives NaN rather than an exception.
-                Dim speedcalc As Double = (((totalspeed / cyclecount) / 1000))
+                Dim speedcalc As Double = totalspeed / cyclecount / 1000
                 patientstoday.Text = "Loaded Today: " & cyclecount
-                speedtoday.Text = "Speed: " & FormatNumber(CDbl(speedcalc), 2) & " secs"
+                speedtoday.Text = "Speed: " & FormatNumber(speedcalc, 2) & " secs"
                 End Using
 
             End If
@@ -472,7 +472,7 @@ Partial Public Class Form1
                     Dim inireader As New StreamReader(progfilepath.Text & "apollosoft\sqlsuite\letopostgresql.ini")
                     sqliniread = inireader.ReadToEnd()
                     inireader.Close()
-                    If sqliniread.ToString.Contains("Param1") Then
+                    If sqliniread.Contains("Param1") Then
                         sqlsuiteopened.Visible = True
                     End If
 
@@ -496,7 +496,7 @@ Partial Public Class Form1
                         If MsgBox("SQShosts.ini does not contain Practice Code: " & natcode.Text & vbCrLf & "Do you wish to correct this?", MsgBoxStyle.YesNo) = vbYes Then
 
                             Dim sqlwriter As New StreamWriter("C:\windows\sqshosts.ini")
-                            sqlwriter.Write((TextBox10.Text).Replace("NATCODE", natcode.Text).Replace("PRACNAME", practicename.Text))
+                            sqlwriter.Write(TextBox10.Text.Replace("NATCODE", natcode.Text).Replace("PRACNAME", practicename.Text))
                             sqlwriter.Close()
                             MsgBox("SQSHosts.ini has been corrected!", MsgBoxStyle.Information)
 
@@ -542,7 +542,7 @@ Partial Public Class Form1
 
                 Dim letologstream As New FileStream(progfilepath.Text & "evmeria medical systems ltd\apolloleto\logs\" & Now.ToString("yyyyMMdd") & "_LETO_LOG_File.txt", FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim letologreader As New StreamReader(letologstream)
-                Dim logfull As String = letologreader.ReadToEnd.ToString
+                Dim logfull As String = letologreader.ReadToEnd
                 letologreader.Close()
                 letologstream.Close()
 
@@ -634,7 +634,6 @@ Partial Public Class Form1
     Private Sub createapolloini_Click(sender As Object, e As EventArgs) Handles createapolloini.Click
         Try
             Dim startinfo As New System.Diagnostics.ProcessStartInfo
-            Dim ATDS As New Process
             startinfo.UseShellExecute = True
             startinfo.FileName = "C:\Leto Install\Apollo.ini.Creator.exe"
             startinfo.WindowStyle = ProcessWindowStyle.Normal

@@ -63,7 +63,6 @@ Partial Public Class Form1
         Try
             If progfilepath.Text.Contains("86") = True Then
                 Dim startInfo As New ProcessStartInfo()
-                Dim process As New Process()
                 startInfo.UseShellExecute = True
                 startInfo.FileName = "C:\leto install\ApolloInstall_LetoPostgreSQL_64bit.EXE"
                 startInfo.WindowStyle = ProcessWindowStyle.Normal
@@ -72,7 +71,6 @@ Partial Public Class Form1
             Else
 
                 Dim startInfo As New ProcessStartInfo()
-                Dim process As New Process()
                 startInfo.UseShellExecute = True
                 startInfo.FileName = "C:\leto install\ApolloInstall_LetoPostgreSQL.EXE"
                 startInfo.WindowStyle = ProcessWindowStyle.Normal
@@ -102,7 +100,6 @@ Partial Public Class Form1
         End Try
         Try
             Dim startInfo As New ProcessStartInfo()
-            Dim process As New Process()
             startInfo.UseShellExecute = True
             startInfo.FileName = "C:\Leto Install\setup.exe"
             startInfo.WindowStyle = ProcessWindowStyle.Normal
@@ -128,12 +125,10 @@ Partial Public Class Form1
         Dim trycounter As Integer = 2
         Dim pgconnection As New NpgsqlConnection()
         Dim pgcommand As New NpgsqlCommand()
-        Dim connectionstring As String
         Dim ds As New DataSet
         Try
             If natcode.Text.ToLower.Contains("z") Then
-                connectionstring = postgresconnectinstring
-                pgconnection.ConnectionString = connectionstring
+                pgconnection.ConnectionString = postgresconnectinstring
                 pgconnection.Open()
                 pgcommand.Connection = pgconnection
                 pgcommand.CommandType = CommandType.Text
@@ -198,7 +193,7 @@ trymakingchanges:
             Else
                 Dim answer As String
                 answer = InputBox("please enter full path of postgresql folder up until the version number Example path below:" & vbCrLf & "'C:\program files\postgresql\9.4'", "Enter path", "C:\program files\postgresql\9.4")
-                postinstallpath.Text = answer.ToString
+                postinstallpath.Text = answer
                 trycounter = trycounter - 1
                 If trycounter = 0 Then
                     GoTo restartpostgres

@@ -95,7 +95,7 @@ Partial Public Class Form1
         If errorslogged <> "" Then
             PictureBox25.Visible = True
         End If
-        installiomessage.Text = "[IP " & gatewaypracip.Text & "] " + vbNewLine + "[DOM/HOST " & Environment.UserDomainName.ToString & "\" & Environment.MachineName.ToString & " ]" + vbNewLine
+        installiomessage.Text = "[IP " & gatewaypracip.Text & "] " + vbNewLine + "[DOM/HOST " & Environment.UserDomainName & "\" & Environment.MachineName & " ]" + vbNewLine
     End Sub
     ''' <summary>
     ''' Takes the first subdirectory GetDirectories returns, and the API does not guarantee that
@@ -114,10 +114,9 @@ Partial Public Class Form1
     Public Sub regulatorversion()
         Try
             If LTEENABLED = False Then
-                FileVersionInfo.GetVersionInfo("C:\Program Files (x86)\Apollosoft\EDT\Evmeria.Orpheus.Service.Regulator.exe")
                 ' Passes when "1.20" appears anywhere in FileVersion. A missing exe or a Nothing
                 ' FileVersion throws into the Catch, so no message is added in that case.
-                If Not FileVersionInfo.GetVersionInfo("C:\Program Files (x86)\Apollosoft\EDT\Evmeria.Orpheus.Service.Regulator.exe").FileVersion.ToString.Contains("1.20") Then
+                If Not FileVersionInfo.GetVersionInfo("C:\Program Files (x86)\Apollosoft\EDT\Evmeria.Orpheus.Service.Regulator.exe").FileVersion.Contains("1.20") Then
                     ' Messages are newline-terminated, so errorslogged reads as one problem per
                     ' line.
                     errorslogged = errorslogged & "Please Download and Run EvmeriaRegulatorTLS12Update.exe. The Link is on Downloads Tab." & vbNewLine
@@ -143,9 +142,7 @@ Partial Public Class Form1
                 Dim myPort As Integer = 22
                 Dim myHost As String = "provider.emishealthinsights.co.uk"
 
-                ' The result is compared as text, so this works whether IsPortOpen returns a
-                ' Boolean or the string "True".
-                If IsPortOpen(myHost, myPort).ToString.ToLower.Contains("true") Then
+                If IsPortOpen(myHost, myPort) Then
                     PictureBox24.Image = My.Resources._20070211135919_Green_tick
                     regulatoroutbound = True
                 End If
@@ -163,7 +160,7 @@ Partial Public Class Form1
             Dim myPort As Integer = 443
             Dim myHost As String = "sftp.vendor-cloud.example"
 
-            If IsPortOpen(myHost, myPort).ToString.ToLower.Contains("true") Then
+            If IsPortOpen(myHost, myPort) Then
                 PictureBox22.Image = My.Resources._20070211135919_Green_tick
                 awsoutboundfromedt = True
             End If
@@ -212,13 +209,13 @@ Partial Public Class Form1
         Dim myXmlTextReader As XmlTextReader = Nothing
         Try
 
-            Dim Obj(), Found() As String, i As Integer
+            Dim Found() As String, i As Integer
             Dim Objdoc As New XmlDocument
             ' With no resolver, external DTDs and entities in the file are not fetched.
             Objdoc.XmlResolver = Nothing
             Dim Filepath As String = "C:\EvmeriaShared\EvmeriaSoft\AdHocFiles\reportEvents.xml"
             Objdoc.Load(Filepath)
-            ' The document is loaded only to count the root's children, which sizes the arrays.
+            ' The document is loaded only to count the root's children, which sizes the array.
             ' With zero children, Found(0) throws into the Catch.
             Dim count As Integer = Objdoc.DocumentElement.ChildNodes.Count
             Filepath = Nothing
@@ -231,7 +228,6 @@ Partial Public Class Form1
             myXmlTextReader.Read()
             'Read to a desired element in the reader.
             ReDim Found(count - 1)
-            ReDim Obj(count - 1)
             ' After the declaration and root are skipped, this positions the reader on the first
             ' child element.
             myXmlTextReader.Read()
@@ -239,9 +235,9 @@ Partial Public Class Form1
                 ' VB Trim turns a missing attribute (Nothing) into "", so elements without
                 ' targetURL are skipped below. Duplicates are also skipped.
                 Found(i) = Trim(myXmlTextReader.GetAttribute("targetURL"))
-                If Found(i).ToString <> "" Then
-                    If Not ComboBox3.Items.Contains(Found(i).ToString) Then
-                        ComboBox3.Items.Add(Found(i).ToString)
+                If Found(i) <> "" Then
+                    If Not ComboBox3.Items.Contains(Found(i)) Then
+                        ComboBox3.Items.Add(Found(i))
                     End If
                 End If
                 myXmlTextReader.Read() 'Read the next node.
@@ -277,7 +273,7 @@ Partial Public Class Form1
             ' One controller is reused for every service, so MachineName and ServiceName must be
             ' set before each Refresh. Status throws for a service that does not exist, which
             ' gives the grey N/A state.
-            ServiceController1.MachineName = Environment.MachineName.ToString
+            ServiceController1.MachineName = Environment.MachineName
             ServiceController1.ServiceName = "EvmeriaGuardian"
             ServiceController1.Refresh()
 
@@ -295,7 +291,7 @@ Partial Public Class Form1
         End Try
         'check services
         Try
-            ServiceController1.MachineName = Environment.MachineName.ToString
+            ServiceController1.MachineName = Environment.MachineName
             ServiceController1.ServiceName = "Evmeria Leto"
             ServiceController1.Refresh()
 
@@ -314,7 +310,7 @@ Partial Public Class Form1
         End Try
         'check services
         Try
-            ServiceController1.MachineName = Environment.MachineName.ToString
+            ServiceController1.MachineName = Environment.MachineName
             ServiceController1.ServiceName = "A3Client"
             ServiceController1.Refresh()
 
@@ -333,7 +329,7 @@ Partial Public Class Form1
         End Try
         'check services
         Try
-            ServiceController1.MachineName = Environment.MachineName.ToString
+            ServiceController1.MachineName = Environment.MachineName
             ' An empty or Nothing sqlinstancefound makes the ServiceName assignment throw, which
             ' shows N/A and sets apollomedrunning to False.
             ServiceController1.ServiceName = sqlinstancefound
@@ -357,7 +353,7 @@ Partial Public Class Form1
 
         'check services
         Try
-            ServiceController1.MachineName = Environment.MachineName.ToString
+            ServiceController1.MachineName = Environment.MachineName
             ServiceController1.ServiceName = "EvmeriaRegulator"
             ServiceController1.Refresh()
 
@@ -382,7 +378,7 @@ Partial Public Class Form1
             If foundpostgresservices <= 1 Then
 
 
-                ServiceController1.MachineName = Environment.MachineName.ToString
+                ServiceController1.MachineName = Environment.MachineName
                 ServiceController1.ServiceName = postgresservicenamefound
                 ServiceController1.Refresh()
 
@@ -408,7 +404,7 @@ Partial Public Class Form1
 
         'check services
         Try
-            ServiceController1.MachineName = Environment.MachineName.ToString
+            ServiceController1.MachineName = Environment.MachineName
             ServiceController1.ServiceName = "EvmeriaDataCollection"
             ServiceController1.Refresh()
 

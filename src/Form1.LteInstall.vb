@@ -110,7 +110,6 @@ Partial Public Class Form1
 
         Try
             Dim startinfo As New ProcessStartInfo()
-            Dim objprocess As New Process()
 
             startinfo.UseShellExecute = True
             startinfo.FileName = "C:\Evmeria LTE\LTECloudInstaller.exe"
@@ -131,7 +130,6 @@ Partial Public Class Form1
         Try
 
             Dim startinfo As New ProcessStartInfo()
-            Dim objprocess As New Process()
 
             With startinfo
 
@@ -218,7 +216,6 @@ Partial Public Class Form1
 
         Try
             Dim startinfo As New ProcessStartInfo()
-            Dim objprocess As New Process()
 
             startinfo.UseShellExecute = True
             startinfo.FileName = "C:\Evmeria LTE\Evmeria.ini.Creator.exe"
@@ -238,7 +235,6 @@ Partial Public Class Form1
 
         Try
             Dim startinfo As New ProcessStartInfo()
-            Dim objprocess As New Process()
 
             startinfo.UseShellExecute = True
             startinfo.FileName = "C:\Evmeria LTE\EvmeriaDataCollectionPracticePackage_Client.exe"

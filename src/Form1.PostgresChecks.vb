@@ -31,7 +31,7 @@ Partial Public Class Form1
         Try
             'Get the size of the folder at the specified path.
             Dim p = (((CreateObject("Scripting.FileSystemObject").GetFolder("C:\Program Files\PostgreSQL").size / 1024) / 1024) / 1024)
-            postgressize.Text = "Size: " & FormatNumber(CDbl(p), 2) & " Gb"
+            postgressize.Text = "Size: " & FormatNumber(p, 2) & " Gb"
         Catch ex As Exception
 
             postgressize.Text = "Size N/A"

@@ -443,7 +443,7 @@ Partial Public Class Form1
         Try
             ' The path always ends in a backslash, so callers append folder names without a
             ' separator.
-            progfilepath.Text = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\".Trim
+            progfilepath.Text = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\"
             ' This relies on ProgramFiles returning the (x86) folder, which is what a 32-bit
             ' process on 64-bit Windows gets.
             If progfilepath.Text.Contains("86") Then
@@ -470,7 +470,7 @@ Partial Public Class Form1
                 Button12.Text = "PostGres 10"
             End If
 
-            winfilepath.Text = System.Environment.GetEnvironmentVariable("windir") & "\".Trim
+            winfilepath.Text = System.Environment.GetEnvironmentVariable("windir") & "\"
 
 
         Catch ex As Exception
@@ -479,7 +479,7 @@ Partial Public Class Form1
         Try
             ' The A2Client.INI write in readlogandinifiles needs this folder to exist.
             If Directory.Exists(progfilepath.Text & "Apollosoft\") = False Then
-                Directory.CreateDirectory((progfilepath.Text & "Apollosoft\"))
+                Directory.CreateDirectory(progfilepath.Text & "Apollosoft\")
             End If
         Catch ex As Exception
 
@@ -552,7 +552,7 @@ Partial Public Class Form1
                         Dim ipproperties As Net.NetworkInformation.IPInterfaceProperties = thisNic.GetIPProperties
                         For Each ipinfo As Net.NetworkInformation.UnicastIPAddressInformation In IpInfos
                             Try
-                                readinfiles.AppendText(("IP Address : " & ipinfo.Address.ToString & System.Environment.NewLine))
+                                readinfiles.AppendText("IP Address : " & ipinfo.Address.ToString & System.Environment.NewLine)
                             Catch ex As Exception
                             End Try
                         Next
@@ -570,13 +570,13 @@ Partial Public Class Form1
                         If line.Contains("%") Then
                         Else
                             If line.Contains(": 192.") Then
-                                ipfound.Text = line.Replace("IP Address : ", "".Trim)
+                                ipfound.Text = line.Replace("IP Address : ", "")
                             End If
                             If line.Contains(": 172.") Then
-                                ipfound.Text = line.Replace("IP Address : ", "".Trim)
+                                ipfound.Text = line.Replace("IP Address : ", "")
                             End If
                             If line.Contains(": 10.") Then
-                                ipfound.Text = line.Replace("IP Address : ", "".Trim)
+                                ipfound.Text = line.Replace("IP Address : ", "")
                             End If
                         End If
 

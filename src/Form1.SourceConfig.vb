@@ -18,7 +18,7 @@ Partial Public Class Form1
                 ' One controller is reused for three services, so the name is set again and
                 ' Refresh is called before each Status read. Stop only sends the request and does
                 ' not wait for the service to stop.
-                ServiceController1.MachineName = System.Environment.MachineName.ToString()
+                ServiceController1.MachineName = System.Environment.MachineName
                 ServiceController1.ServiceName = "EvmeriaRegulator"
                 ServiceController1.Refresh()
                 If ServiceController1.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then
@@ -34,7 +34,7 @@ Partial Public Class Form1
             Try
                 ' The postgresql service is left running when clinsys contains "inps".
                 If clinsys.Text.ToLower.Contains("inps") = False Then
-                    ServiceController1.MachineName = System.Environment.MachineName.ToString()
+                    ServiceController1.MachineName = System.Environment.MachineName
                     ServiceController1.ServiceName = "postgresql"
                     ServiceController1.Refresh()
                     If ServiceController1.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then
@@ -49,7 +49,7 @@ Partial Public Class Form1
                 postgresservice.Text = ex.Message
             End Try
             Try
-                ServiceController1.MachineName = System.Environment.MachineName.ToString()
+                ServiceController1.MachineName = System.Environment.MachineName
                 ServiceController1.ServiceName = "A3Client"
                 ServiceController1.Refresh()
                 If ServiceController1.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then
@@ -63,9 +63,7 @@ Partial Public Class Form1
                 a3client.Text = ex.Message
             End Try
             Try
-                ' Comparing an Integer with Nothing compares it with 0, so this runs whenever the
-                ' list has any entries.
-                If ((tasksrunning.Items.Count <> Nothing)) Then
+                If tasksrunning.Items.Count <> 0 Then
                     tasksrunning.SelectedIndex = 0
                     For index = 0 To tasksrunning.Items.Count - 1
                         tasksrunning.SelectedIndex = index
@@ -75,7 +73,7 @@ Partial Public Class Form1
                             ' for that entry, and the taskkill pass below goes over the list
                             ' again.
                             For Each proc As Process In Process.GetProcesses()
-                                If proc.ProcessName.Contains(tasksrunning.SelectedItem) AndAlso (proc.ProcessName.ToString.ToLower.Contains("msiexec") = False) Then
+                                If proc.ProcessName.Contains(tasksrunning.SelectedItem) AndAlso (proc.ProcessName.ToLower.Contains("msiexec") = False) Then
                                     proc.Kill()
                                 End If
                             Next proc
@@ -92,7 +90,7 @@ Partial Public Class Form1
                             If tasksrunning.SelectedItem.ToString.ToLower.Contains("msiexec") = False Then
                                 Try
                                     Threading.Thread.Sleep(100)
-                                    Shell("taskkill /s " & System.Environment.MachineName.ToString() & " /f /im " & Chr(34) & tasksrunning.SelectedItem & ".exe" & Chr(34), 2)
+                                    Shell("taskkill /s " & System.Environment.MachineName & " /f /im " & Chr(34) & tasksrunning.SelectedItem & ".exe" & Chr(34), 2)
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -113,7 +111,7 @@ Partial Public Class Form1
             If MsgBox("Are you sure you wish to Stop " & sqlinstancefound & " Running?", vbYesNo) = MsgBoxResult.No Then Exit Sub
         End If
         Try
-            ServiceController2.MachineName = System.Environment.MachineName.ToString()
+            ServiceController2.MachineName = System.Environment.MachineName
             ServiceController2.ServiceName = sqlinstancefound
             ServiceController2.Refresh()
             ' This toggles the service: anything not Stopped is stopped, and Stopped is started.
@@ -200,8 +198,8 @@ Partial Public Class Form1
             Dim sbSQL As New SqlCommandBuilder(SourceConfigtable)
             ' Bracket quoting lets the generated commands handle column names with spaces or
             ' reserved words.
-            sbSQL.QuotePrefix = ("[")
-            sbSQL.QuoteSuffix = ("]")
+            sbSQL.QuotePrefix = "["
+            sbSQL.QuoteSuffix = "]"
             Try
                 ' FillSchema runs before Fill so the table gets its key and column constraints.
                 ' SqlCommandBuilder can only generate update commands when the source table has a
@@ -243,8 +241,8 @@ Partial Public Class Form1
                         SourceConfigtable = New SqlDataAdapter("SELECT * FROM [EDTV2].[dbo].[" & sqlservercombo.SelectedItem.ToString.Replace("]", "]]") & "]", oCon)
                         notesgrid.ForeColor = Color.Black
                         Dim sbSQL As New SqlCommandBuilder(SourceConfigtable)
-                        sbSQL.QuotePrefix = ("[")
-                        sbSQL.QuoteSuffix = ("]")
+                        sbSQL.QuotePrefix = "["
+                        sbSQL.QuoteSuffix = "]"
                         Try
                             SourceConfigtable.FillSchema(dsSupplies, SchemaType.Source, "sqlselected")
                             SourceConfigtable.Fill(dsSupplies, "sqlselected")
@@ -439,7 +437,6 @@ Partial Public Class Form1
         Else
             Try
                 Dim startinfo As New System.Diagnostics.ProcessStartInfo
-                Dim proc As New System.Diagnostics.Process()
                 ' Verb "runas" only takes effect with UseShellExecute set to True. Cancelling the
                 ' elevation prompt throws, and the message is shown.
                 startinfo.UseShellExecute = True

@@ -245,38 +245,37 @@ Partial Public Class Form1
             ' Each branch starts again from fileString, so when several system checks match, only
             ' the last matching branch's replacements are kept.
             If clinsys.Text = "INPS IM1" Then
-                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-INPS.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.Replace("updatepatchexe", "EvmeriaIMUpdate-INPS.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
             If clinsys.Text = "EMIS IM1" Then
-                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-EMIS.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.Replace("updatepatchexe", "EvmeriaIMUpdate-EMIS.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
             If clinsys.Text = "TPP IM1" Then
-                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-TPP.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.Replace("updatepatchexe", "EvmeriaIMUpdate-TPP.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
             If clinsys.Text.ToLower.Contains("leto") Then
-                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaUpdate-LETO.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.Replace("updatepatchexe", "EvmeriaUpdate-LETO.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
 
             If clinsys.Text.Contains("Micro") Then
-                downloadlinksfound.Text = fileString.ToString.Replace("updatepatchexe", "EvmeriaIMUpdate-Microtest.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
+                downloadlinksfound.Text = fileString.Replace("updatepatchexe", "EvmeriaIMUpdate-Microtest.exe").Replace("OSVER", osversion.Text.Substring(0, 2))
             End If
 
 
-            For Each line1 As String In Me.downloadlinksfound.Lines
-                Dim linktoadd As String = line1
+            For Each linktoadd As String In Me.downloadlinksfound.Lines
                 Dim charsRemoved As Integer = linktoadd.IndexOf("=") + 1
                 ' Lines without "=" are added unchanged to both lists, so the two lists stay the
                 ' same length and index-aligned.
-                If Not linktoadd.ToString.Contains("=") Then
-                    ListBox1.Items.Add(linktoadd.ToString)
-                    ListBox3.Items.Add(linktoadd.ToString)
+                If Not linktoadd.Contains("=") Then
+                    ListBox1.Items.Add(linktoadd)
+                    ListBox3.Items.Add(linktoadd)
                 Else
                     ListBox1.Items.Add(linktoadd.Substring(charsRemoved))
-                    If linktoadd.ToString.ToLower.Contains(".exe") Then
+                    If linktoadd.ToLower.Contains(".exe") Then
                         ListBox3.Items.Add(linktoadd.Substring(linktoadd.LastIndexOf("/") + 1))
                     Else
                         ListBox3.Items.Add(linktoadd.Substring(charsRemoved))
@@ -295,7 +294,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub windows10error()
         Try
-            If System.IO.Directory.Exists("C:\Users\" & Environment.UserName.ToString & "\AppData\Local\VirtualStore\Program Files (x86)\Apollosoft\A2\Client\Queue") Then
+            If System.IO.Directory.Exists("C:\Users\" & Environment.UserName & "\AppData\Local\VirtualStore\Program Files (x86)\Apollosoft\A2\Client\Queue") Then
                 errorslogged = errorslogged & " - VirtualStore folder detected.. upload problems may occur" & vbNewLine
             End If
         Catch ex As Exception
@@ -371,11 +370,11 @@ Partial Public Class Form1
             ' the one checked against the installed version. A "TPP Schema " line sets
             ' srtablesneeded to the rest of that line.
             For Each line As String In Me.readinfiles.Lines
-                If line.ToString.ToLower.Contains(clinsys.Text.ToLower) Then
+                If line.ToLower.Contains(clinsys.Text.ToLower) Then
                     downloadtextfileresults = line
                 End If
 
-                If line.ToString.Contains("TPP Schema ") Then
+                If line.Contains("TPP Schema ") Then
                     srtablesneeded = line.Replace("TPP Schema ", "")
                 End If
 
@@ -389,8 +388,7 @@ Partial Public Class Form1
         If clinsys.Text.ToLower.Contains("emis im1") Then
             Try
                 Dim myFileVersionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaIMUpdate-EMIS.exe")
-                Dim myFileVersionInfoA As FileVersionInfo = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaIMUpdate-EMIS.exe")
-                If downloadtextfileresults.Contains(myFileVersionInfoA.FileVersion) Then
+                If downloadtextfileresults.Contains(myFileVersionInfo.FileVersion) Then
                 Else
                     PictureBox15.Image = My.Resources.Red_Battle_X
                 End If
@@ -403,9 +401,8 @@ Partial Public Class Form1
         ' Contains("tpp") matches every TPP variant, not only "TPP IM1".
         If clinsys.Text.ToLower.Contains("tpp") Then
             Try
-                Dim myFileVersionInfoT As FileVersionInfo = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaIMUpdate-TPP.exe")
-                Dim myFileVersionInfoTA As FileVersionInfo = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaIMUpdate-TPP.exe")
-                If downloadtextfileresults.Contains(myFileVersionInfoTA.FileVersion) Then
+                Dim myFileVersionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaIMUpdate-TPP.exe")
+                If downloadtextfileresults.Contains(myFileVersionInfo.FileVersion) Then
                 Else
                     PictureBox15.Image = My.Resources.Red_Battle_X
                 End If
@@ -416,11 +413,10 @@ Partial Public Class Form1
         End If
         If clinsys.Text.ToLower.Contains("leto") Then
             Try
-                Dim myFileVersionInfol As FileVersionInfo = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaUpdate-LETO.exe")
-                Dim myFileVersionInfola As FileVersionInfo = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaUpdate-LETO.exe")
+                Dim myFileVersionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo("c:\apolloshared\EvmeriaUpdate-LETO.exe")
                 ' The LETO check compares ProductVersion, while the EMIS and TPP checks compare
                 ' FileVersion.
-                If downloadtextfileresults.Contains(myFileVersionInfola.ProductVersion) Then
+                If downloadtextfileresults.Contains(myFileVersionInfo.ProductVersion) Then
                 Else
                     PictureBox15.Image = My.Resources.Red_Battle_X
                 End If
@@ -443,7 +439,7 @@ Partial Public Class Form1
 
                 PictureBox19.Image = My.Resources._20070211135919_Green_tick
                 edtv2result = updateedtv2sql("SELECT Value FROM [EDTV2].[dbo].[SourceConfiguration] where name = 'CANDATALOAD'")
-                If edtv2valuefound.ToString.ToLower.Contains("false") Then
+                If edtv2valuefound.ToLower.Contains("false") Then
                     PictureBox19.Image = My.Resources.Red_Battle_X
                 End If
             End If
@@ -467,7 +463,7 @@ Partial Public Class Form1
             For i As Integer = 0 To services.Length - 1
                 ' Every service whose name contains "postgres" is counted, but only the last one
                 ' found is checked for status.
-                If services(i).ServiceName.ToString.ToLower.Contains("postgres") Then
+                If services(i).ServiceName.ToLower.Contains("postgres") Then
                     foundpostgresservices = foundpostgresservices + 1
                     postgresservicenamefound = services(i).ServiceName
                 End If
@@ -475,16 +471,16 @@ Partial Public Class Form1
 
                 ' This sets the connection string only when the APOLLOMED instance service exists;
                 ' otherwise sqlserverstringpassword keeps its previous text.
-                If services(i).ServiceName.ToString.Contains("MSSQL$APOLLOMED") Then
+                If services(i).ServiceName.Contains("MSSQL$APOLLOMED") Then
                     sqlinstancefound = services(i).ServiceName
-                    sqlserverstringpassword.Text = "Data Source=.\" & services(i).ServiceName.ToString & ";Initial Catalog=EDTV2;user id=sa;password=" & My.Settings.SqlServerPassword
+                    sqlserverstringpassword.Text = "Data Source=.\" & services(i).ServiceName & ";Initial Catalog=EDTV2;user id=sa;password=" & My.Settings.SqlServerPassword
                 End If
             Next
         Catch ex As Exception
 
         End Try
         Try
-            ServiceController1.MachineName = System.Environment.MachineName.ToString
+            ServiceController1.MachineName = System.Environment.MachineName
             ' Refresh is needed after changing ServiceName so that Status reflects the new
             ' service. A service that does not exist throws, and the flag stays False.
             ServiceController1.ServiceName = sqlinstancefound
@@ -493,7 +489,7 @@ Partial Public Class Form1
         Catch ex As Exception
         End Try
         Try
-            ServiceController1.MachineName = System.Environment.MachineName.ToString
+            ServiceController1.MachineName = System.Environment.MachineName
             ServiceController1.ServiceName = postgresservicenamefound
             ServiceController1.Refresh()
             If ServiceController1.Status = ServiceProcess.ServiceControllerStatus.Running Then postgresrunning = True
@@ -518,12 +514,10 @@ Partial Public Class Form1
 
         Try
             conn.Open()
-            Dim sql1 As String = TextBox13.Text
             Dim com As SqlCommand = New SqlCommand()
-            com.CommandText = sql1
+            com.CommandText = TextBox13.Text
             com.CommandType = CommandType.Text
-            ' The string "30" converts to an Integer timeout of 30 seconds.
-            com.CommandTimeout = "30"
+            com.CommandTimeout = 30
             com.Connection = conn
             Dim dt As DataTable = New DataTable()
             dt.Load(com.ExecuteReader())

@@ -80,7 +80,7 @@ Partial Public Class Form1
                     myfiles(3) = FileObject.LastWriteTime
                     Dim lvi = New ListViewItem(myfiles)
                     ' Any name containing marker.txt is neither listed nor counted.
-                    If Not filestring.ToString.ToLower.Contains("marker.txt") Then
+                    If Not filestring.ToLower.Contains("marker.txt") Then
                         ListView1.Items.Add(lvi)
                         x = x + 1
                     End If
@@ -154,7 +154,7 @@ Partial Public Class Form1
                         Dim lvi = New ListViewItem(myfiles)
                         ' Only this first queue folder skips index.xml. Its count rises only for
                         ' listed files, while the two folders below count every file.
-                        If Not filestring.ToString.ToLower.Contains("index.xml") Then
+                        If Not filestring.ToLower.Contains("index.xml") Then
                             ListView2.Items.Add(lvi)
                             y = y + 1
                         End If
@@ -311,9 +311,9 @@ Partial Public Class Form1
                     oCmd = New SqlCommand
                     oCmd.CommandText = oSQL
                     oCmd.CommandType = CommandType.Text
-                    ' The string is converted to 5 seconds. Because of this short limit, a slow
-                    ' server ends in the catch rather than hanging the tab change.
-                    oCmd.CommandTimeout = "5"
+                    ' Five seconds: with this short limit, a slow server ends in the catch rather
+                    ' than hanging the tab change.
+                    oCmd.CommandTimeout = 5
                     oCmd.Connection = oCon
                     Dim oData = New DataTable
                     oData.Load(oCmd.ExecuteReader)
@@ -453,7 +453,7 @@ Partial Public Class Form1
 
             Try
 
-                ServiceController2.MachineName = Environment.MachineName.ToString
+                ServiceController2.MachineName = Environment.MachineName
                 ServiceController2.ServiceName = postgresservicenamefound
                 ' Refresh reloads the status for the newly set service name. Without it, Status
                 ' could reflect an earlier query.
@@ -593,7 +593,6 @@ Partial Public Class Form1
 
         Try
             Dim p = New Diagnostics.ProcessStartInfo
-            Dim q As New Diagnostics.Process
             p.UseShellExecute = True
 
             p.FileName = progfilepath.Text & "Selvoto\SQLSuite\appremsqlsuite.exe"

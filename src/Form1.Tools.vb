@@ -13,12 +13,10 @@ Partial Public Class Form1
         Dim dbcon As New Npgsql.NpgsqlConnection
 
         Dim dbcmd As New NpgsqlCommand
-        Dim sSQL As String
 
         Dim ds As New DataSet
         Try
-            sSQL = postgresconnectinstring
-            dbcon.ConnectionString = sSQL
+            dbcon.ConnectionString = postgresconnectinstring
             dbcon.Open()
             dbcmd.Connection = dbcon
             dbcmd.CommandType = CommandType.Text
@@ -32,8 +30,7 @@ Partial Public Class Form1
             dbcon.Close()
         End Try
         Try
-            sSQL = postgresconnectinstring
-            dbcon.ConnectionString = sSQL
+            dbcon.ConnectionString = postgresconnectinstring
             dbcon.Open()
             dbcmd.Connection = dbcon
             dbcmd.CommandType = CommandType.Text
@@ -53,8 +50,7 @@ Partial Public Class Form1
         End Try
 
         Try
-            sSQL = postgresconnectinstring
-            dbcon.ConnectionString = sSQL
+            dbcon.ConnectionString = postgresconnectinstring
             dbcon.Open()
             dbcmd.Connection = dbcon
             dbcmd.CommandType = CommandType.Text
@@ -85,7 +81,7 @@ Partial Public Class Form1
         Try
             If System.IO.File.Exists(progfilepath.Text + "Windows Installer Clean Up\msicuu.exe") = True Then
                 Dim proc As New System.Diagnostics.Process()
-                proc.StartInfo.FileName = (progfilepath.Text + "Windows Installer Clean Up\msicuu.exe")
+                proc.StartInfo.FileName = progfilepath.Text + "Windows Installer Clean Up\msicuu.exe"
                 proc.StartInfo.Verb = "runas"
                 proc.StartInfo.UseShellExecute = True
                 proc.Start()
@@ -152,7 +148,7 @@ Partial Public Class Form1
     Private Sub apolloguardian_Click(sender As Object, e As EventArgs) Handles apolloguardian.Click
         Try
 
-            ServiceController2.MachineName = System.Environment.MachineName.ToString()
+            ServiceController2.MachineName = System.Environment.MachineName
             ServiceController2.ServiceName = "EvmeriaGuardian"
             ServiceController2.Refresh()
             If ServiceController2.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then
@@ -260,7 +256,7 @@ Partial Public Class Form1
 
                 Try
                     Thread.Sleep(1000)
-                    ServiceController2.MachineName = System.Environment.MachineName.ToString()
+                    ServiceController2.MachineName = System.Environment.MachineName
                     ServiceController2.ServiceName = "A3Client"
                     ServiceController2.Refresh()
                     If ServiceController2.Status <> ServiceProcess.ServiceControllerStatus.Running Then
@@ -307,7 +303,6 @@ Partial Public Class Form1
                 MsgBox("Password Reset Successfully.  Password has 1 at the end", MsgBoxStyle.Information)
                 Try
                     Dim startinfo As New ProcessStartInfo
-                    Dim P As New Process
                     startinfo.UseShellExecute = True
                     startinfo.FileName = progfilepath.Text + "Apollosoft\SQLSuite\appremsqlsuite.exe"
                     startinfo.WindowStyle = ProcessWindowStyle.Normal
@@ -350,7 +345,7 @@ Partial Public Class Form1
 
                 End Try
                 Try
-                    ServiceController2.MachineName = System.Environment.MachineName.ToString()
+                    ServiceController2.MachineName = System.Environment.MachineName
                     ServiceController2.ServiceName = "A3Client"
                     ServiceController2.Refresh()
                     If ServiceController2.Status <> ServiceProcess.ServiceControllerStatus.Stopped Then

@@ -25,7 +25,7 @@ Public Class metrics
 
         ' These values are read from Form1's controls, so Form1 must already be filled in before
         ' this window loads.
-        TextBox1.Text = "Nat Code: " & Form1.natcode.Text.ToString & vbNewLine & "Prac Name: " & Form1.practicename.Text.ToString & vbNewLine & "OS: " & Form1.osversion.Text & vbNewLine & "N3 IP: " & Form1.gatewaypracip.Text.ToString & vbNewLine & "Public IP: " & publicip & vbNewLine & "HostName: " & Form1.machinename.Text & vbNewLine & vbNewLine
+        TextBox1.Text = "Nat Code: " & Form1.natcode.Text & vbNewLine & "Prac Name: " & Form1.practicename.Text & vbNewLine & "OS: " & Form1.osversion.Text & vbNewLine & "N3 IP: " & Form1.gatewaypracip.Text & vbNewLine & "Public IP: " & publicip & vbNewLine & "HostName: " & Form1.machinename.Text & vbNewLine & vbNewLine
 
         Try
             Dim hrs As String = ""
@@ -36,7 +36,7 @@ Public Class metrics
             Dim sh As String = days & " Days " & hrs & "Hrs"
             ' TickCount turns negative after about 24.9 days of uptime, and Replace strips that
             ' minus sign.
-            TextBox1.Text = TextBox1.Text & vbNewLine & "User: " & Environment.UserName & vbNewLine & "Domain: " & Environment.UserDomainName & vbNewLine & "Logged In For: " & sh.ToString.Replace("-", "") & vbNewLine & vbNewLine & derp & vbNewLine & loadedcode
+            TextBox1.Text = TextBox1.Text & vbNewLine & "User: " & Environment.UserName & vbNewLine & "Domain: " & Environment.UserDomainName & vbNewLine & "Logged In For: " & sh.Replace("-", "") & vbNewLine & vbNewLine & derp & vbNewLine & loadedcode
 
         Catch ex As Exception
 
