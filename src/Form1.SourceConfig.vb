@@ -81,7 +81,7 @@ Partial Public Class Form1
                         End Try
                     Next
                     ' This gives the killed processes a second to exit before taskkill runs on the
-                    ' exact image name (entry plus ".exe"). Style 2 runs each taskkill minimized.
+                    ' exact image name (entry plus ".exe"). Each taskkill runs minimized.
                     Threading.Thread.Sleep(1000)
                     If tasksrunning.Items.Count > 0 Then
                         tasksrunning.SelectedIndex = 0
@@ -90,7 +90,7 @@ Partial Public Class Form1
                             If tasksrunning.SelectedItem.ToString.ToLower.Contains("msiexec") = False Then
                                 Try
                                     Threading.Thread.Sleep(100)
-                                    Shell("taskkill /s " & System.Environment.MachineName & " /f /im " & Chr(34) & tasksrunning.SelectedItem & ".exe" & Chr(34), 2)
+                                    Shell("taskkill /s " & System.Environment.MachineName & " /f /im " & Chr(34) & tasksrunning.SelectedItem & ".exe" & Chr(34), AppWinStyle.MinimizedFocus)
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -429,7 +429,7 @@ Partial Public Class Form1
                         forceremasfile = line.Replace(natcode.Text, "").Replace("=", "")
                     End If
                 Next
-                Shell(progfilepath.Text & "Selvoto\SQLSuite\appremsqlsuite.exe " & forceremasfile, 2)
+                Shell(progfilepath.Text & "Selvoto\SQLSuite\appremsqlsuite.exe " & forceremasfile, AppWinStyle.MinimizedFocus)
                 Exit Sub
             Catch ex As Exception
                 MsgBox(ex.Message)
